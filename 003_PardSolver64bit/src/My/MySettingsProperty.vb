@@ -1,0 +1,21 @@
+Option Strict Off
+Option Explicit On
+
+Namespace My
+
+    ''' <summary>
+    ''' Gives My.Settings, the default instance of MySettings.
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.PardSolver64bit.My.MySettings
+            Get
+                Return Global.PardSolver64bit.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
