@@ -237,7 +237,8 @@ namespace Revit.MS
 		{
 			Element e = (Element)obj;
 
-			// Arrays of different length always give 1, whichever side is longer.
+			// Arrays of different length order by length, so line members and plates can share
+			// one sorted list.
 			if (Cord.Length == e.Cord.Length) 
 			{
 				for (int i = 0; i < Cord.Length; i++)
@@ -249,7 +250,7 @@ namespace Revit.MS
 				}
 			}
 			else
-				return 1;
+				return Cord.Length > e.Cord.Length ? 1 : -1;
 
 			// these two elements are the same in geometry
 			// however, they may still have different angle
