@@ -1078,8 +1078,10 @@ namespace FenviLio
         public void ProvideFault(Exception error, MessageVersion version, ref Message fault)
         {
             const string detailStr = @"Exception caught at GlobalErrorHandler{0}Method: {1}{2}Message:{3}";
+            // The Sender code is given outright: Mono's FaultException has no default code and
+            // cannot write a fault without one.
             FaultException serviceError = new FaultException(string.Format(detailStr, Environment.NewLine, error.TargetSite.Name,
-                 Environment.NewLine, error.Message));
+                 Environment.NewLine, error.Message), new FaultCode("Sender"));
 
             MessageFault faultMessage = serviceError.CreateMessageFault();
             fault = Message.CreateMessage(version, faultMessage, serviceError.Action);

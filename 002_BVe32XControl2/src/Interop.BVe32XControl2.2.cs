@@ -15,6 +15,23 @@ namespace BVe32XControl2 {
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("BVe32XControl2.IBVe32XEvents\0\0")]
     public class BVe32XClass : BVe32X, IBVe32X, IBVe32XEvents_Event {
+        public virtual extern event IBVe32XEvents_OnHchangedEventHandler OnHchanged;
+        public virtual extern event IBVe32XEvents_OnAchangedEventHandler OnAchanged;
+        public virtual extern event IBVe32XEvents_OnIDChangedEventHandler OnIDChanged;
+        public virtual extern event IBVe32XEvents_OnBrowsedEventHandler OnBrowsed;
+        public virtual extern event IBVe32XEvents_OnSelectedEventHandler OnSelected;
+        public virtual extern event IBVe32XEvents_OnSiteLoadedEventHandler OnSiteLoaded;
+        public virtual extern event IBVe32XEvents_OnSiteSavedEventHandler OnSiteSaved;
+        public virtual extern event IBVe32XEvents_OnEditedEventHandler OnEdited;
+        public virtual extern event IBVe32XEvents_OnCalculatedEventHandler OnCalculated;
+        public virtual extern event IBVe32XEvents_OnOptionsSetEventHandler OnOptionsSet;
+        public virtual extern event IBVe32XEvents_OnSiteBuiltEventHandler OnSiteBuilt;
+        public virtual extern event IBVe32XEvents_OnWizardRunEventHandler OnWizardRun;
+        public virtual extern event IBVe32XEvents_OnIDUnknownEventHandler OnIDUnknown;
+        public virtual extern event IBVe32XEvents_OnAccessDeniedEventHandler OnAccessDenied;
+        public virtual extern event IBVe32XEvents_OnAuthorizedEventHandler OnAuthorized;
+        public virtual extern event IBVe32XEvents_OnClickEventHandler OnClick;
+        public virtual extern event IBVe32XEvents_OnKeyPressEventHandler OnKeyPress;
         /// <summary>
         /// Every member has no managed body. MethodImplOptions.InternalCall with
         /// MethodCodeType.Runtime tells the CLR to supply the call through the COM interface, so
