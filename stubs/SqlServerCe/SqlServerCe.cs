@@ -18,11 +18,14 @@ namespace System.Data.SqlServerCe
             Sqlite = new SqliteConnection(SqliteConnectionString(connectionString));
         }
 
-        /// <summary>Keeps only the Data Source, the file that both providers open.</summary>
+        /// <summary>
+        /// Keeps only the Data Source, the file that both providers open; no ambient transaction
+        /// is joined.
+        /// </summary>
         internal static string SqliteConnectionString(string connectionString)
         {
             var builder = new DbConnectionStringBuilder { ConnectionString = connectionString };
-            return "Data Source=" + builder["Data Source"] + ";FailIfMissing=True";
+            return "Data Source=" + builder["Data Source"] + ";FailIfMissing=True;Enlist=N";
         }
 
         public void Open() { Sqlite.Open(); }

@@ -28,7 +28,7 @@ namespace RenleDor.Tests
         string Database(string name, params string[] statements)
         {
             string file = Path.Combine(dir, name);
-            using (var connection = new SqliteConnection("Data Source=" + file))
+            using (var connection = new SqliteConnection("Data Source=" + file + ";Enlist=N"))
             {
                 connection.Open();
                 foreach (string sql in statements)
@@ -41,7 +41,7 @@ namespace RenleDor.Tests
         static List<object[]> Rows(string file, string sql)
         {
             var rows = new List<object[]>();
-            using (var connection = new SqliteConnection("Data Source=" + file))
+            using (var connection = new SqliteConnection("Data Source=" + file + ";Enlist=N"))
             {
                 connection.Open();
                 using (var reader = new SqliteCommand(sql, connection).ExecuteReader())
