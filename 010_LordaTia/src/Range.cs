@@ -424,6 +424,57 @@ namespace LordaTia
         /// Inserts the text at the selection as a superscript
         /// </summary>
         /// <param name="text">the text to insert</param>
+        public void setStyleAndText(String style, String text)
+        {
+            // The text takes the style, and the cursor moves past it.
+            myRange.Text = text;
+            myRange.Style = style;
+            Selection.GetSelection().Start = myRange.End;
+        }
+
+        public void setStyleTextAndBold(String style, String text)
+        {
+            myRange.Text = text;
+            myRange.Style = style;
+            myRange.Font.Bold = 1;
+            Selection.GetSelection().Start = myRange.End;
+            // Bold is turned off at the cursor so that later typing is normal text.
+            Selection.GetSelection().Font.Bold = 0;
+        }
+
+        public void wingDingsN(String text)
+        {
+            String font = Selection.GetSelection().Font.Name;
+            myRange.Text = text;
+            myRange.Font.Name = "Wingdings";
+            Selection.GetSelection().Start = myRange.End;
+            Selection.GetSelection().Font.Name = font;
+        }
+
+        public void print(String calculationText, Boolean windLoading)
+        {
+            // The calculation becomes a table, '_' and '^' runs become subscripts and superscripts,
+            // and the text between '#' pairs is made bold; the cursor ends after the table.
+            myRange.Text = calculationText;
+            convertTextToTable(windLoading);
+            findSubscript();
+            findSuperscript();
+            findHeadings();
+        }
+
+        public void printCalcWiz(String calculationText)
+        {
+            // The calculation wizard's rows are printed in four columns; no text prints nothing.
+            if (calculationText == "")
+            {
+                return;
+            }
+            myRange.Text = calculationText;
+            convertTextToTable(false);
+            calcWizSubscript();
+            findHeadings();
+        }
+
         public void superscriptD(String text)
         {
             int selectionStart = Selection.GetSelection().Start;

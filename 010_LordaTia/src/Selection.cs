@@ -57,6 +57,11 @@ namespace LordaTia
             return selection;
         }
 
+        public static Word.Selection get()
+        {
+            return GetSelection();
+        }
+
         /// <summary>
         /// Hides Word and stops screen redraws during bulk output. The caller must pass true
         /// afterwards to show Word again.

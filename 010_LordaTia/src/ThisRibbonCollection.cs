@@ -15,6 +15,10 @@ namespace LordaTia
     [System.Diagnostics.DebuggerNonUserCode]
     internal sealed class ThisRibbonCollection : Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
     {
+        internal ThisRibbonCollection(Microsoft.Office.Tools.Ribbon.RibbonFactory factory) : base(factory)
+        {
+        }
+
         internal PowerPadRibbon PowerPadRibbon
         {
             get { return this.GetRibbon<PowerPadRibbon>(); }
