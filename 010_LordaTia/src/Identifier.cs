@@ -101,7 +101,7 @@ namespace LordaTia
         private void upperCaseSymbols()
         {
             //alpha(α)
-            myIdentifiers.Add("~APLHA", "Α");
+            myIdentifiers.Add("~ALPHA", "Α");
             //beta(β)
             myIdentifiers.Add("~BETA", "Β");
             //chi(φ)

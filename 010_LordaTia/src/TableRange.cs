@@ -413,7 +413,7 @@ namespace LordaTia
             this.myTable.Cell(2, 4).Range.Text = perNode ? ("Node " + nodeReaction2) : "Support Reactions (kN)";
             this.myTable.Cell(3, 2).Range.Text = "Rx → (kN)";
             this.myTable.Cell(3, 3).Range.Text = "Ry ↑ (kN)";
-            this.myTable.Cell(3, 5).Range.Text = "Ry ↑ (kN)";
+            this.myTable.Cell(3, 5).Range.Text = "Rx → (kN)";
             this.myTable.Cell(3, 6).Range.Text = "Ry ↑ (kN)";
             this.styleHeadings(true, new int[] { 1, 1, 3, 6 });
         }
@@ -423,7 +423,7 @@ namespace LordaTia
             this.myTable.Cell(1, 1).Range.Text = tableTitle;
             this.myTable.Cell(2, 1).Range.Text = perNode ? "Node" : "Load Case";
             this.myTable.Cell(2, 2).Range.Text = perNode ? ("Node " + nodeReaction1) : "Support Reactions (kN)";
-            this.myTable.Cell(2, 5).Range.Text = perNode ? "Node" : "Load Case";
+            this.myTable.Cell(2, 3).Range.Text = perNode ? "Node" : "Load Case";
             this.myTable.Cell(2, 4).Range.Text = perNode ? ("Node " + nodeReaction2) : "Support Reactions (kN)";
             this.myTable.Cell(3, 2).Range.Text = "Rx → (kN)";
             this.myTable.Cell(3, 3).Range.Text = "Ry ↑ (kN)";

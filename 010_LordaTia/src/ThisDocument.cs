@@ -1,5 +1,6 @@
 using System;
 using System.ServiceModel;
+using System.Threading;
 using WcfServiceRenleDor;
 
 namespace LordaTia
@@ -22,10 +23,20 @@ namespace LordaTia
             registry.getAndUpdateFields();
             registry.updateGUID();
 
+            // The operations run on the document's own thread, as Word runs its customizations;
+            // Mono's WCF does not do this itself.
+            SynchronizationContext documentThread = SynchronizationContext.Current;
+            Action<Action> onDocumentThread = work =>
+            {
+                if (documentThread == null)
+                    work();
+                else
+                    documentThread.Send(state => work(), null);
+            };
             Service1 service = new Service1();
-            service.vScrollPrintDelegate = () => new VScrollPrint().main();
-            service.wordActionsDelegate = () => new WordAction().main();
-            service.setCalcDelegate = () => new CalculationWizard().main();
+            service.vScrollPrintDelegate = () => onDocumentThread(() => new VScrollPrint().main());
+            service.wordActionsDelegate = () => onDocumentThread(() => new WordAction().main());
+            service.setCalcDelegate = () => onDocumentThread(() => new CalculationWizard().main());
             serviceHost = new ServiceHost(service, new Uri(ServiceAddress));
             serviceHost.AddServiceEndpoint(typeof(IService1), new BasicHttpBinding(), "");
             serviceHost.Open();

@@ -10,8 +10,12 @@ namespace Microsoft.Office.Interop.Word
     public class Range
     {
         internal Story Story;
-        private int start, end;
+        private int startAt, endAt;
         private Find find;
+
+        // A range keeps within its story when text is taken out of the story.
+        private int start { get { return Math.Min(startAt, Story.Length); } set { startAt = value; } }
+        private int end { get { return Math.Max(start, Math.Min(endAt, Story.Length)); } set { endAt = value; } }
 
         internal Range(Story story, int start, int end)
         {

@@ -1,53 +1,67 @@
 using System;
+using System.Diagnostics;
 using System.IO;
 using System.ServiceModel;
-using Microsoft.Office.Interop.Word;
-using Microsoft.Win32;
 using WcfServiceRenleDor;
-using Xunit;
 
 namespace RenleDor.Tests
 {
     /// <summary>
-    /// PowerPad as the host example starts it, once for the test run: Word's stand-in opens a
-    /// document with the title block properties, ThisDocument's Startup runs and hosts the service.
+    /// PowerPad started as its users start it: the host example runs in its own process on a
+    /// document file, and a WCF client of the test's drives the service. Stopping it saves the
+    /// document, which is then read back.
     /// </summary>
-    public class PowerPadFixture : IDisposable
+    public sealed class PowerPadProcess : IDisposable
     {
         public static readonly string DataFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "RenleDor");
-        public readonly Application Word = new Application();
-        public readonly LordaTia.ThisDocument Document;
-        public readonly IService1 Client;
+        public static readonly string EmptyDocument = "PowerPad document\nheader:\nbody:\n\n";
 
-        public PowerPadFixture()
+        readonly Process host;
+        readonly string file = Path.Combine(Path.GetTempPath(), "powerpad-" + Guid.NewGuid().ToString("N") + ".ppd");
+        public readonly IService1 Client;
+        public string Output = "";
+
+        public PowerPadProcess(string document = null)
         {
             Directory.CreateDirectory(DataFolder);
-            RegistryKey settings = Registry.CurrentUser.CreateSubKey(@"Software\RenleDor\Settings08");
-            string[] titleBlock = { "Acme Structures", "Civil and Structural", "2 High Street", "Newtown NT1 1AA", "Tel : 01234 567890          Fax : 01234 567891" };
-            for (int i = 0; i < titleBlock.Length; i++)
-                settings.SetValue("T" + (i + 1), titleBlock[i]);
-            string file = Path.Combine(Path.GetTempPath(), "powerpad-" + Guid.NewGuid().ToString("N") + ".ppd");
-            File.WriteAllText(file, "PowerPad document\nproperty T1: \nproperty T2: \nproperty T3: \nproperty T4: \nproperty T5: \nproperty T6: \n"
-                + "header:\n«field=DOCPROPERTY T1|»\nbody:\n\n");
+            File.WriteAllText(file, document ?? EmptyDocument);
             string address = "http://localhost:" + TestPorts.Next() + "/WcfServiceRenleDor/Service1/";
-            LordaTia.ThisDocument.ServiceAddress = address;
-            Document = PowerPadHost.Program.Start(Word, file);
+            var start = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PowerPadHost.exe") + "\" \"" + file + "\" " + address)
+            {
+                UseShellExecute = false,
+                RedirectStandardInput = true,
+                RedirectStandardOutput = true,
+            };
+            host = Process.Start(start);
+            // The host says so once the service is open.
+            string line;
+            while ((line = host.StandardOutput.ReadLine()) != null && !line.StartsWith("PowerPad open"))
+                Output += line + "\n";
+            if (line == null)
+                throw new InvalidOperationException("PowerPad did not start: " + Output);
+            Output += line + "\n";
             Client = new ChannelFactory<IService1>(new BasicHttpBinding(), address).CreateChannel();
+        }
+
+        /// <summary>Stops the host, which saves the document, and gives back what was saved after "body:".</summary>
+        public string Stop()
+        {
+            ((IClientChannel)Client).Abort();
+            host.StandardInput.WriteLine();
+            Output += host.StandardOutput.ReadToEnd();
+            host.WaitForExit();
+            string saved = File.ReadAllText(file);
+            return saved;
+        }
+
+        public static string Body(string saved)
+        {
+            return saved.Substring(saved.IndexOf("body:\n") + 6);
         }
 
         public static void Export(string name, params string[] lines)
         {
             File.WriteAllLines(Path.Combine(DataFolder, name), lines);
-        }
-
-        /// <summary>The document as SaveAs2 writes it, read back from the file.</summary>
-        public string Saved()
-        {
-            string file = Path.GetTempFileName();
-            Word.ActiveDocument.SaveAs2(file);
-            string text = File.ReadAllText(file);
-            File.Delete(file);
-            return text;
         }
 
         public static string ErrorLog()
@@ -63,13 +77,18 @@ namespace RenleDor.Tests
 
         public void Dispose()
         {
-            ((IClientChannel)Client).Abort();
-            Document.RunShutdown();
+            if (!host.HasExited)
+                host.Kill();
+            File.Delete(file);
         }
     }
+}
 
-    [CollectionDefinition("PowerPad")]
-    public class PowerPadCollection : ICollectionFixture<PowerPadFixture>
+namespace RenleDor.Tests
+{
+    /// <summary>The PowerPad tests share the data folder's export files, so they run one at a time.</summary>
+    [Xunit.CollectionDefinition("PowerPad")]
+    public class PowerPadCollection
     {
     }
 }

@@ -1,80 +1,84 @@
 using System.IO;
-using System.Linq;
 using Microsoft.Win32;
 using Xunit;
 
 namespace RenleDor.Tests
 {
-    /// <summary>PowerPad's start in the Word stand-in, and the service it hosts.</summary>
+    /// <summary>PowerPad's start from the host example, and the service it hosts.</summary>
     [Collection("PowerPad")]
     public class PowerPadStartTests
     {
-        readonly PowerPadFixture powerPad;
-
-        public PowerPadStartTests(PowerPadFixture powerPad)
+        static void TitleBlock(params string[] lines)
         {
-            this.powerPad = powerPad;
+            // Closing the key writes it out for the host's process.
+            using (RegistryKey settings = Registry.CurrentUser.CreateSubKey(@"Software\RenleDor\Settings08"))
+                for (int i = 0; i < lines.Length; i++)
+                    settings.SetValue("T" + (i + 1), lines[i]);
         }
 
-        dynamic Property(string name)
-        {
-            return ((Microsoft.Office.Interop.Word.DocumentProperties)powerPad.Word.ActiveDocument.CustomDocumentProperties)[name].Value;
-        }
+        const string TitleBlockDocument = "PowerPad document\nproperty T1: \nproperty T2: \nproperty T3: \nproperty T4: \nproperty T5: \nproperty T6: \n"
+            + "header:\n«field=DOCPROPERTY T1|»\nbody:\n\n";
 
         [Fact]
         public void StartupFillsTheTitleBlockAndGivesAFreshGuid()
         {
-            Assert.Equal("Acme Structures", Property("T1"));
-            Assert.Equal("Newtown NT1 1AA", Property("T4"));
-            Assert.Equal("Tel : 01234 567890", Property("T5"));
-            Assert.Equal("Fax : 01234 567891", Property("T6"));
-            string guid = Property("PowerPadGUID");
+            TitleBlock("Acme Structures", "Civil and Structural", "2 High Street", "Newtown NT1 1AA", "Tel : 01234 567890          Fax : 01234 567891");
+            string saved;
+            using (var powerPad = new PowerPadProcess(TitleBlockDocument))
+                saved = powerPad.Stop();
+            Assert.Contains("property T1: Acme Structures\nproperty T2: Civil and Structural\nproperty T3: 2 High Street\n"
+                + "property T4: Newtown NT1 1AA\nproperty T5: Tel : 01234 567890\nproperty T6: Fax : 01234 567891\n", saved);
+            Assert.Contains("«field=DOCPROPERTY T1|Acme Structures»", saved);
+            string guid = (string)Registry.CurrentUser.OpenSubKey(@"Software\RenleDor\Settings08").GetValue("PowerPadDocGUID");
             Assert.Matches("^[0-9A-F]{8}$", guid);
-            Assert.Equal(guid, Registry.CurrentUser.OpenSubKey(@"Software\RenleDor\Settings08").GetValue("PowerPadDocGUID"));
-            Assert.Contains("«field=DOCPROPERTY T1|Acme Structures»", powerPad.Saved());
+            Assert.Contains("property PowerPadGUID: " + guid + "\n", saved);
 
             // The stock first line brings the placeholder lines instead.
-            Registry.CurrentUser.CreateSubKey(@"Software\RenleDor\Settings08").SetValue("T1", "RenleDor PowerPad");
-            string[] titleBlock = new LordaTia.Registry().getAndUpdateFields();
-            Assert.Equal("RenleDor User Company", titleBlock[0]);
-            Assert.Equal("application directory.", titleBlock[3]);
-            Assert.Equal("", titleBlock[4]);
-            Assert.Equal("RenleDor User Company", Property("T1"));
+            TitleBlock("RenleDor PowerPad");
+            using (var powerPad = new PowerPadProcess(TitleBlockDocument))
+                saved = powerPad.Stop();
+            Assert.Contains("property T1: RenleDor User Company\nproperty T2: To place your details here, please copy your custom\n"
+                + "property T3: user title block file to the RenleDor\nproperty T4: application directory.\nproperty T5: \nproperty T6: \n", saved);
+            Assert.DoesNotContain("property PowerPadGUID: " + guid + "\n", saved);
         }
 
         [Fact]
         public void CheckVstoAnswersAndSetCalcPrintsTheWizardFile()
         {
-            Assert.True(powerPad.Client.CheckVSTO());
-            PowerPadFixture.Export("WExport.txt", "Calculation wizard", "v1",
+            PowerPadProcess.Export("WExport.txt", "Calculation wizard", "v1",
                 "Sub-Heading", "Loads", "", "", "", "", "",
                 "=Dead load", "g_k", "1000", "= 2.5", "kN/m2", "", "",
                 "Sub-Heading (Reset)", "Checks", "", "", "", "", "",
                 "Moment", "=M_Ed = 10", "######", "-12.0", "kNm", "", "");
-            powerPad.Client.SetCalc();
-            string saved = powerPad.Saved();
-            Assert.Contains("«style=PPHeading2»Loads\n«table widths=141.732;212.598;70.866;68.031 borders=»\n"
-                + "| Dead load | g«sub»k | «align=right» 2.5  | «align=right»kN/m² |\n«/table»\n"
-                + "«style=PPHeading1»Checks\n«table widths=141.732;212.598;70.866;68.031 borders=»\n"
-                + "| Moment | M«sub»Ed«» = 10 | «align=right»12.0  | «align=right»kNm |\n«/table»", saved);
-            Assert.True(powerPad.Word.Visible);
+            using (var powerPad = new PowerPadProcess())
+            {
+                Assert.True(powerPad.Client.CheckVSTO());
+                powerPad.Client.SetCalc();
+                Assert.Equal("«style=PPHeading2»Loads\n«table widths=141.732;212.598;70.866;68.031 borders=»\n"
+                    + "| Dead load | g«sub»k | «align=right» 2.5  | «align=right»kN/m² |\n«/table»\n"
+                    + "«style=PPHeading1»Checks\n«table widths=141.732;212.598;70.866;68.031 borders=»\n"
+                    + "| Moment | M«sub»Ed«» = 10 | «align=right»12.0  | «align=right»kNm |\n«/table»\n", PowerPadProcess.Body(powerPad.Stop()));
+            }
         }
 
         [Fact]
         public void AMissingExportOrABrokenLineIsLoggedAndWordShown()
         {
-            PowerPadFixture.ClearErrorLog();
-            File.Delete(Path.Combine(PowerPadFixture.DataFolder, "WExport.txt"));
-            powerPad.Client.SetCalc();
-            Assert.Contains("CalculationWizard_main(): ", PowerPadFixture.ErrorLog());
-            Assert.True(powerPad.Word.Visible);
+            using (var powerPad = new PowerPadProcess())
+            {
+                PowerPadProcess.ClearErrorLog();
+                File.Delete(Path.Combine(PowerPadProcess.DataFolder, "WExport.txt"));
+                powerPad.Client.SetCalc();
+                Assert.Contains("CalculationWizard_main(): ", PowerPadProcess.ErrorLog());
 
-            // A record cut short by the end of the file breaks the print.
-            PowerPadFixture.ClearErrorLog();
-            PowerPadFixture.Export("WExport.txt", "Calculation wizard", "v1", "=Dead load", "g_k");
-            powerPad.Client.SetCalc();
-            Assert.Contains("CalculationWizard_main(): ", PowerPadFixture.ErrorLog());
-            Assert.True(powerPad.Word.Visible);
+                // A record cut short by the end of the file breaks the print.
+                PowerPadProcess.ClearErrorLog();
+                PowerPadProcess.Export("WExport.txt", "Calculation wizard", "v1", "=Dead load", "g_k");
+                powerPad.Client.SetCalc();
+                Assert.Contains("CalculationWizard_main(): ", PowerPadProcess.ErrorLog());
+                powerPad.Stop();
+                Assert.EndsWith("; Word visible\n", powerPad.Output);
+            }
         }
     }
 }
