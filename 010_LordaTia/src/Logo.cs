@@ -8,13 +8,14 @@ namespace LordaTia
     class Logo
     {
         /// <summary>
-        /// Puts the logo into the page header in place of the one there. With useStored the
-        /// stored file is used; otherwise the user chooses a picture, which is then stored.
+        /// Puts the logo into the page header in place of the one there: the picture file that the
+        /// RenleDor program stored in the registry, or, when askUser is set, one the user chooses,
+        /// which is then stored.
         /// </summary>
-        public static void changeLogo(bool useStored)
+        public static void changeLogo(bool askUser)
         {
             string path = Registry.getRegistryValue("Settings08", "Logo", "");
-            if (!useStored)
+            if (askUser)
             {
                 using (OpenFileDialog dialog = new OpenFileDialog())
                 {

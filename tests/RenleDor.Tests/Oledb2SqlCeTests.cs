@@ -28,36 +28,62 @@ namespace RenleDor.Tests
         string Database(string name, params string[] statements)
         {
             string file = Path.Combine(dir, name);
-            using (var connection = new SqliteConnection("Data Source=" + file + ";Enlist=N"))
+            return OnOwnThread(() =>
             {
-                connection.Open();
-                foreach (string sql in statements)
-                    using (var command = new SqliteCommand(sql, connection))
-                        command.ExecuteNonQuery();
-            }
-            return file;
+                using (var connection = new SqliteConnection("Data Source=" + file))
+                {
+                    connection.Open();
+                    foreach (string sql in statements)
+                        using (var command = new SqliteCommand(sql, connection))
+                            command.ExecuteNonQuery();
+                }
+                return file;
+            });
         }
 
         static List<object[]> Rows(string file, string sql)
         {
-            var rows = new List<object[]>();
-            using (var connection = new SqliteConnection("Data Source=" + file + ";Enlist=N"))
+            return OnOwnThread(() =>
             {
-                connection.Open();
-                using (var reader = new SqliteCommand(sql, connection).ExecuteReader())
-                    while (reader.Read())
-                    {
-                        var row = new object[reader.FieldCount];
-                        reader.GetValues(row);
-                        rows.Add(row);
-                    }
-            }
-            return rows;
+                var rows = new List<object[]>();
+                using (var connection = new SqliteConnection("Data Source=" + file))
+                {
+                    connection.Open();
+                    using (var reader = new SqliteCommand(sql, connection).ExecuteReader())
+                        while (reader.Read())
+                        {
+                            var row = new object[reader.FieldCount];
+                            reader.GetValues(row);
+                            rows.Add(row);
+                        }
+                }
+                return rows;
+            });
+        }
+
+        /// <summary>
+        /// Does the work on a thread of its own, as the program's process would: WCF tests in this
+        /// process can leave an ambient transaction on pool threads, which SQLite would join.
+        /// </summary>
+        static T OnOwnThread<T>(Func<T> work)
+        {
+            T result = default(T);
+            Exception failure = null;
+            var thread = new System.Threading.Thread(() =>
+            {
+                try { result = work(); }
+                catch (Exception e) { failure = e; }
+            });
+            thread.Start();
+            thread.Join();
+            if (failure != null)
+                throw failure;
+            return result;
         }
 
         static int Run(params string[] args)
         {
-            return (int)Assembly.Load("OLEDB2SQLCE").EntryPoint.Invoke(null, new object[] { args });
+            return OnOwnThread(() => (int)Assembly.Load("OLEDB2SQLCE").EntryPoint.Invoke(null, new object[] { args }));
         }
 
         [Fact]

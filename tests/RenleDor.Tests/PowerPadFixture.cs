@@ -14,23 +14,29 @@ namespace RenleDor.Tests
     public sealed class PowerPadProcess : IDisposable
     {
         public static readonly string DataFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "RenleDor");
-        public static readonly string EmptyDocument = "PowerPad document\nheader:\nbody:\n\n";
 
         readonly Process host;
-        readonly string file = Path.Combine(Path.GetTempPath(), "powerpad-" + Guid.NewGuid().ToString("N") + ".ppd");
+        public readonly string file = Path.Combine(Path.GetTempPath(), "powerpad-" + Guid.NewGuid().ToString("N") + ".ppd");
         public readonly IService1 Client;
         public string Output = "";
+        /// <summary>The host's working folder, where a document that was never saved is saved.</summary>
+        public readonly string WorkingFolder = Path.Combine(Path.GetTempPath(), "powerpad-host-" + Guid.NewGuid().ToString("N"));
 
-        public PowerPadProcess(string document = null)
+        /// <summary>Starts PowerPad on a document file holding the given text, or on a new document when it is null.</summary>
+        public PowerPadProcess(string document = "PowerPad document\nheader:\nbody:\n\n")
         {
             Directory.CreateDirectory(DataFolder);
-            File.WriteAllText(file, document ?? EmptyDocument);
+            if (document != null)
+                File.WriteAllText(file, document);
             string address = "http://localhost:" + TestPorts.Next() + "/WcfServiceRenleDor/Service1/";
+            Directory.CreateDirectory(WorkingFolder);
             var start = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PowerPadHost.exe") + "\" \"" + file + "\" " + address)
             {
                 UseShellExecute = false,
                 RedirectStandardInput = true,
                 RedirectStandardOutput = true,
+                RedirectStandardError = true,
+                WorkingDirectory = WorkingFolder,
             };
             host = Process.Start(start);
             // The host says so once the service is open.
@@ -38,7 +44,7 @@ namespace RenleDor.Tests
             while ((line = host.StandardOutput.ReadLine()) != null && !line.StartsWith("PowerPad open"))
                 Output += line + "\n";
             if (line == null)
-                throw new InvalidOperationException("PowerPad did not start: " + Output);
+                throw new InvalidOperationException("PowerPad did not start: " + Output + host.StandardError.ReadToEnd());
             Output += line + "\n";
             Client = new ChannelFactory<IService1>(new BasicHttpBinding(), address).CreateChannel();
         }
@@ -80,6 +86,7 @@ namespace RenleDor.Tests
             if (!host.HasExited)
                 host.Kill();
             File.Delete(file);
+            Directory.Delete(WorkingFolder, true);
         }
     }
 }
