@@ -243,7 +243,7 @@ namespace Microsoft.Office.Interop.Word
         {
             Match widths = Regex.Match(head, "widths=([^ »]*)");
             List<float> columnWidths = widths.Groups[1].Value.Split(';').Select(w => float.Parse(w, CultureInfo.InvariantCulture)).ToList();
-            Table table = new Table(story, columnWidths.Count, rows.Select(r => new List<List<Ch>>()).ToList(), new CharFormat());
+            Table table = new Table(story, columnWidths.Count, rows.Count, new CharFormat());
             table.ColumnWidths.Clear();
             table.ColumnWidths.AddRange(columnWidths);
             Match borders = Regex.Match(head, "borders=([^ »]*)");
@@ -261,7 +261,7 @@ namespace Microsoft.Office.Interop.Word
                         Cell above = table.Grid[r - 1][column];
                         for (int c = above.Left; c <= above.Right; c++)
                             table.Grid[r][c] = above;
-                        chars.Add(table.NewEndMark(above, true));
+                        chars.Add(table.EndMark(above, true));
                         column = above.Right + 1;
                         continue;
                     }
@@ -279,7 +279,7 @@ namespace Microsoft.Office.Interop.Word
                     string text = Regex.Replace(cellText, "«(span|shade|valign)=[^»]*»", "");
                     CharFormat paragraph = new CharFormat();
                     chars.AddRange(ReadRun(story, text, paragraph, true));
-                    chars.Add(table.NewEndMark(cell, false));
+                    chars.Add(table.EndMark(cell, false));
                     column += columns;
                 }
                 chars.Add(new Ch { Mark = Mark.RowEnd, Table = table, F = new CharFormat() });

@@ -172,8 +172,8 @@ namespace Microsoft.Office.Interop.Word
             int columns = NumColumns == null || NumColumns == Type.Missing ? rows.Max(r => r.Count) : Convert.ToInt32(NumColumns);
             CharFormat format = FirstFormat.Clone();
             Story.Chars.RemoveRange(start, end - start);
-            Table table = new Table(Story, columns, rows, format);
-            Story.Chars.InsertRange(start, table.Layout());
+            Table table = new Table(Story, columns, rows.Count, format);
+            Story.Chars.InsertRange(start, table.Layout(rows));
             end = start + table.Length;
             return table;
         }

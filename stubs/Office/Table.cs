@@ -20,25 +20,25 @@ namespace Microsoft.Office.Interop.Word
         internal readonly Ch StartMark;
         internal readonly Dictionary<WdBorderType, Border> borders = new Dictionary<WdBorderType, Border>();
 
-        internal Table(Story story, int columns, List<List<List<Ch>>> rows, CharFormat format)
+        internal Table(Story story, int columns, int rows, CharFormat format)
         {
             Story = story;
             StartMark = new Ch { Mark = Mark.TableStart, Table = this, F = format };
             ColumnWidths = Enumerable.Repeat(PageWidth / columns, columns).ToList();
-            foreach (List<List<Ch>> row in rows)
+            for (int r = 0; r < rows; r++)
                 Grid.Add(Enumerable.Range(0, columns).Select(c => new Cell(this)).ToArray());
-            pending = rows;
         }
 
-        private List<List<List<Ch>>> pending;
-
-        /// <summary>The table's characters as first laid out: each row's cell texts and marks.</summary>
-        internal List<Ch> Layout()
+        /// <summary>
+        /// The table's characters as first laid out from each row's fields: a cell for each field,
+        /// the last cell taking any fields beyond the table's columns.
+        /// </summary>
+        internal List<Ch> Layout(List<List<List<Ch>>> rows)
         {
             var chars = new List<Ch> { StartMark };
             for (int r = 0; r < Grid.Count; r++)
             {
-                List<List<Ch>> fields = pending[r];
+                List<List<Ch>> fields = rows[r];
                 int columns = Grid[r].Length;
                 for (int c = 0; c < columns; c++)
                 {
@@ -55,11 +55,10 @@ namespace Microsoft.Office.Interop.Word
                 }
                 chars.Add(new Ch { Mark = Mark.RowEnd, Table = this, F = StartMark.F.Clone() });
             }
-            pending = null;
             return chars;
         }
 
-        private Ch EndMark(Cell cell, bool continuation)
+        internal Ch EndMark(Cell cell, bool continuation)
         {
             return new Ch { Mark = Mark.CellEnd, Table = this, Cell = cell, Cont = continuation, F = StartMark.F.Clone() };
         }
@@ -134,11 +133,6 @@ namespace Microsoft.Office.Interop.Word
         internal IEnumerable<Cell> CellsOfColumn(int column)
         {
             return Grid.Select(r => r[column]).Distinct();
-        }
-
-        internal Ch NewEndMark(Cell cell, bool continuation)
-        {
-            return EndMark(cell, continuation);
         }
 
         internal void InsertRow(int before)
