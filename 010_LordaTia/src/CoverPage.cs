@@ -8,11 +8,7 @@ namespace LordaTia
     /// </summary>
     class CoverPage : Form
     {
-        private static readonly string[] Defaults =
-        {
-            "RenleDor PowerPad", "Example Engineering Services Limited", "1 Example Street, Sampletown",
-            "Example County EX1 2AB", "Tel : +44 (0000) 000000          Fax : +44 (0000) 000001"
-        };
+        private static readonly string[] Defaults = Registry.TitleBlockDefaults;
 
         private readonly TextBox[] lines = new TextBox[Defaults.Length];
 

@@ -420,10 +420,6 @@ namespace LordaTia
         }
 
 
-        /// <summary>
-        /// Inserts the text at the selection as a superscript
-        /// </summary>
-        /// <param name="text">the text to insert</param>
         public void setStyleAndText(String style, String text)
         {
             // The text takes the style, and the cursor moves past it.
@@ -434,10 +430,8 @@ namespace LordaTia
 
         public void setStyleTextAndBold(String style, String text)
         {
-            myRange.Text = text;
-            myRange.Style = style;
+            setStyleAndText(style, text);
             myRange.Font.Bold = 1;
-            Selection.GetSelection().Start = myRange.End;
             // Bold is turned off at the cursor so that later typing is normal text.
             Selection.GetSelection().Font.Bold = 0;
         }
@@ -475,6 +469,10 @@ namespace LordaTia
             findHeadings();
         }
 
+        /// <summary>
+        /// Inserts the text at the selection as a superscript
+        /// </summary>
+        /// <param name="text">the text to insert</param>
         public void superscriptD(String text)
         {
             int selectionStart = Selection.GetSelection().Start;

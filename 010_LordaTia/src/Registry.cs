@@ -12,6 +12,13 @@ namespace LordaTia
         //declare strings to hold title block info
         private string T1, T2, T3, T4, T5, T6;
 
+        // The title block's five lines as they stand until the user stores their own.
+        internal static readonly string[] TitleBlockDefaults =
+        {
+            "RenleDor PowerPad", "Example Engineering Services Limited", "1 Example Street, Sampletown",
+            "Example County EX1 2AB", "Tel : +44 (0000) 000000          Fax : +44 (0000) 000001"
+        };
+
         //declare booleans to  indicate when user is printing cover page only
         private bool coverPage = false;
 
@@ -60,11 +67,11 @@ namespace LordaTia
             string path = getDirectoryPath("");
             if (path != "")
             {
-                T1 = getRegistryValue("Settings08", "T1", "RenleDor PowerPad");
-                T2 = getRegistryValue("Settings08", "T2", "Example Engineering Services Limited");
-                T3 = getRegistryValue("Settings08", "T3", "1 Example Street, Sampletown");
-                T4 = getRegistryValue("Settings08", "T4", "Example County EX1 2AB");
-                T5 = getRegistryValue("Settings08", "T5", "Tel : +44 (0000) 000000          Fax : +44 (0000) 000001");
+                T1 = getRegistryValue("Settings08", "T1", TitleBlockDefaults[0]);
+                T2 = getRegistryValue("Settings08", "T2", TitleBlockDefaults[1]);
+                T3 = getRegistryValue("Settings08", "T3", TitleBlockDefaults[2]);
+                T4 = getRegistryValue("Settings08", "T4", TitleBlockDefaults[3]);
+                T5 = getRegistryValue("Settings08", "T5", TitleBlockDefaults[4]);
 
                 // This runs before setT6Value, so when the placeholder text applies, its empty T5
                 // is what gets split and no breaker is found.
