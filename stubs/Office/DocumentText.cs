@@ -282,7 +282,7 @@ namespace Microsoft.Office.Interop.Word
                     chars.Add(table.EndMark(cell, false));
                     column += columns;
                 }
-                chars.Add(new Ch { Mark = Mark.RowEnd, Table = table, F = new CharFormat() });
+                chars.Add(table.RowEndMark());
             }
             story.Chars.AddRange(chars);
         }

@@ -158,14 +158,7 @@ namespace Microsoft.Office.Interop.Word
             object DefaultTableBehavior = null)
         {
             char separator = Separator is string && ((string)Separator).Length > 0 ? ((string)Separator)[0] : '\t';
-            List<List<Ch>> paragraphs = new List<List<Ch>> { new List<Ch>() };
-            foreach (Ch ch in Story.Chars.Skip(start).Take(end - start))
-            {
-                if (ch.Mark == Mark.None && ch.C == '\r')
-                    paragraphs.Add(new List<Ch>());
-                else
-                    paragraphs[paragraphs.Count - 1].Add(ch);
-            }
+            List<List<Ch>> paragraphs = Split(Story.Chars.Skip(start).Take(end - start), '\r');
             if (paragraphs.Count > 1 && paragraphs[paragraphs.Count - 1].Count == 0)
                 paragraphs.RemoveAt(paragraphs.Count - 1);
             List<List<List<Ch>>> rows = paragraphs.Select(p => Split(p, separator)).ToList();
@@ -178,17 +171,17 @@ namespace Microsoft.Office.Interop.Word
             return table;
         }
 
-        private static List<List<Ch>> Split(List<Ch> paragraph, char separator)
+        private static List<List<Ch>> Split(IEnumerable<Ch> text, char separator)
         {
-            var cells = new List<List<Ch>> { new List<Ch>() };
-            foreach (Ch ch in paragraph)
+            var pieces = new List<List<Ch>> { new List<Ch>() };
+            foreach (Ch ch in text)
             {
                 if (ch.Mark == Mark.None && ch.C == separator)
-                    cells.Add(new List<Ch>());
+                    pieces.Add(new List<Ch>());
                 else
-                    cells[cells.Count - 1].Add(ch);
+                    pieces[pieces.Count - 1].Add(ch);
             }
-            return cells;
+            return pieces;
         }
     }
 

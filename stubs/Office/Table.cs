@@ -53,7 +53,7 @@ namespace Microsoft.Office.Interop.Word
                     }
                     chars.Add(EndMark(Grid[r][c], false));
                 }
-                chars.Add(new Ch { Mark = Mark.RowEnd, Table = this, F = StartMark.F.Clone() });
+                chars.Add(RowEndMark());
             }
             return chars;
         }
@@ -61,6 +61,11 @@ namespace Microsoft.Office.Interop.Word
         internal Ch EndMark(Cell cell, bool continuation)
         {
             return new Ch { Mark = Mark.CellEnd, Table = this, Cell = cell, Cont = continuation, F = StartMark.F.Clone() };
+        }
+
+        internal Ch RowEndMark()
+        {
+            return new Ch { Mark = Mark.RowEnd, Table = this, F = StartMark.F.Clone() };
         }
 
         internal int Length { get { return Range.End - Range.Start; } }
@@ -140,7 +145,7 @@ namespace Microsoft.Office.Interop.Word
             Cell[] row = Enumerable.Range(0, ColumnWidths.Count).Select(c => new Cell(this)).ToArray();
             int at = before < Grid.Count ? SegmentStart(Marks()[before][0]) : Range.End;
             var chars = row.Select(c => EndMark(c, false)).ToList();
-            chars.Add(new Ch { Mark = Mark.RowEnd, Table = this, F = StartMark.F.Clone() });
+            chars.Add(RowEndMark());
             Story.Chars.InsertRange(at, chars);
             Grid.Insert(before, row);
         }
