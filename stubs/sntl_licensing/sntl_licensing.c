@@ -20,8 +20,10 @@ typedef struct entry {
 } entry_t;
 
 typedef struct { entry_t *entries; } attr_t;
-typedef struct { unsigned int vendor_id; attr_t attr; } app_context_t;
-typedef struct { unsigned int vendor_id; attr_t attr; } identity_t;
+/* An application context and an identity each keep a vendor and the attributes they were made with. */
+typedef struct { unsigned int vendor_id; attr_t attr; } holder_t;
+typedef holder_t app_context_t;
+typedef holder_t identity_t;
 
 static char *copy(const char *s)
 {
@@ -98,46 +100,44 @@ void sntl_licensing_attr_delete(attr_t *attr)
     }
 }
 
-int sntl_licensing_app_context_new(unsigned int vendor_id, const attr_t *attr, app_context_t **ctx)
+static int holder_new(unsigned int vendor_id, const attr_t *attr, holder_t **holder)
 {
-    if (ctx == NULL)
+    if (holder == NULL)
         return SNTL_INVALID_ARGUMENT;
-    *ctx = calloc(1, sizeof **ctx);
-    if (*ctx == NULL)
+    *holder = calloc(1, sizeof **holder);
+    if (*holder == NULL)
         return SNTL_NO_MEMORY;
-    (*ctx)->vendor_id = vendor_id;
-    if (copy_attr(&(*ctx)->attr, attr) != SNTL_SUCCESS) {
-        clear(&(*ctx)->attr);
-        free(*ctx);
-        *ctx = NULL;
+    (*holder)->vendor_id = vendor_id;
+    if (copy_attr(&(*holder)->attr, attr) != SNTL_SUCCESS) {
+        clear(&(*holder)->attr);
+        free(*holder);
+        *holder = NULL;
         return SNTL_NO_MEMORY;
     }
     return SNTL_SUCCESS;
+}
+
+static void holder_delete(holder_t *holder)
+{
+    if (holder != NULL) {
+        clear(&holder->attr);
+        free(holder);
+    }
+}
+
+int sntl_licensing_app_context_new(unsigned int vendor_id, const attr_t *attr, app_context_t **ctx)
+{
+    return holder_new(vendor_id, attr, ctx);
 }
 
 void sntl_licensing_app_context_delete(app_context_t *ctx)
 {
-    if (ctx != NULL) {
-        clear(&ctx->attr);
-        free(ctx);
-    }
+    holder_delete(ctx);
 }
 
 int sntl_licensing_identity_new(const app_context_t *ctx, const attr_t *attr, identity_t **identity)
 {
-    if (identity == NULL)
-        return SNTL_INVALID_ARGUMENT;
-    *identity = calloc(1, sizeof **identity);
-    if (*identity == NULL)
-        return SNTL_NO_MEMORY;
-    (*identity)->vendor_id = ctx == NULL ? 0 : ctx->vendor_id;
-    if (copy_attr(&(*identity)->attr, attr) != SNTL_SUCCESS) {
-        clear(&(*identity)->attr);
-        free(*identity);
-        *identity = NULL;
-        return SNTL_NO_MEMORY;
-    }
-    return SNTL_SUCCESS;
+    return holder_new(ctx == NULL ? 0 : ctx->vendor_id, attr, identity);
 }
 
 /* Writes the identity as XML: its vendor and the attributes it was made with. */
@@ -163,44 +163,40 @@ int sntl_licensing_identity_serialize(const identity_t *identity, char **output)
 
 void sntl_licensing_identity_delete(identity_t *identity)
 {
-    if (identity != NULL) {
-        clear(&identity->attr);
-        free(identity);
-    }
+    holder_delete(identity);
 }
 
-/* What needs the licence server is refused: no licence manager answers here. */
+/* What needs the licence server is refused: no licence manager answers here, and there is no output. */
+static int refuse(char **output)
+{
+    if (output != NULL)
+        *output = NULL;
+    return SNTL_NO_SERVER;
+}
+
 int sntl_licensing_transfer(void *ctx, const char *action, const char *scope, const attr_t *attr,
                             const char *recipient, char **output)
 {
     (void)ctx; (void)action; (void)scope; (void)attr; (void)recipient;
-    if (output != NULL)
-        *output = NULL;
-    return SNTL_NO_SERVER;
+    return refuse(output);
 }
 
 int sntl_licensing_install(void *ctx, const char *data, const attr_t *attr, char **output)
 {
     (void)ctx; (void)data; (void)attr;
-    if (output != NULL)
-        *output = NULL;
-    return SNTL_NO_SERVER;
+    return refuse(output);
 }
 
 int sntl_licensing_uninstall(void *ctx, const char *data, char **output)
 {
     (void)ctx; (void)data;
-    if (output != NULL)
-        *output = NULL;
-    return SNTL_NO_SERVER;
+    return refuse(output);
 }
 
 int sntl_licensing_get_info(void *ctx, const char *scope, const char *query, char **output)
 {
     (void)ctx; (void)scope; (void)query;
-    if (output != NULL)
-        *output = NULL;
-    return SNTL_NO_SERVER;
+    return refuse(output);
 }
 
 int sntl_licensing_register_callback(void *ctx, const char *type, void *callback)
