@@ -56,8 +56,7 @@ namespace RenleDor.Tests
             host.StandardInput.WriteLine();
             Output += host.StandardOutput.ReadToEnd();
             host.WaitForExit();
-            string saved = File.ReadAllText(file);
-            return saved;
+            return File.ReadAllText(file);
         }
 
         public static string Body(string saved)
@@ -70,15 +69,16 @@ namespace RenleDor.Tests
             File.WriteAllLines(Path.Combine(DataFolder, name), lines);
         }
 
+        static readonly string ErrorLogFile = Path.Combine(DataFolder, "PowerPad Error Log.txt");
+
         public static string ErrorLog()
         {
-            string log = Path.Combine(DataFolder, "PowerPad Error Log.txt");
-            return File.Exists(log) ? File.ReadAllText(log) : "";
+            return File.Exists(ErrorLogFile) ? File.ReadAllText(ErrorLogFile) : "";
         }
 
         public static void ClearErrorLog()
         {
-            File.Delete(Path.Combine(DataFolder, "PowerPad Error Log.txt"));
+            File.Delete(ErrorLogFile);
         }
 
         public void Dispose()
