@@ -38,6 +38,7 @@ Public Class HomeButton
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        btnHome.BackColor = Color.Gray
 
     End Sub
 
@@ -109,9 +110,6 @@ Public Class HomeButton
         ' With the current outline this gives a 26x26 button at (0, 0).
         btnHome.SetBounds(btnHome.Location.X, btnHome.Location.Y, newWidth, newHeight)
 
-        ' Runs on every repaint, so a repaint while hovering turns the red highlight back to grey.
-        btnHome.BackColor = Color.Gray
-
     End Sub
 
     Private Function polyMaxX(ByVal verts() As Drawing.Point) As Integer
@@ -161,7 +159,7 @@ Public Class HomeButton
 
     Private Sub btnHome_MouseLeave(sender As Object, e As EventArgs) Handles btnHome.MouseLeave
 
-        ' Matches the grey set in SetUpButton.
+        ' Matches the grey set in New.
         btnHome.BackColor = Color.Gray
 
     End Sub

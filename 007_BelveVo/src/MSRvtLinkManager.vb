@@ -293,6 +293,8 @@ Public Class MSRvtLinkManager
         End If
         SaveSoapData(mLink)
         RaiseEvent SaveLinkInModelFile(mLinkFileName)
+        mLinkFileName = ""
+        mLink = Nothing
         LinkFileName = ""
         UpdateLinkStatLbl()
     End Sub

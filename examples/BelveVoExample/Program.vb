@@ -15,7 +15,7 @@ Module Program
         End If
         manager.NewFile = Boolean.Parse(args(2))
         AddHandler manager.SaveLinkInModelFile, Sub(path) Console.WriteLine("link saved in model: " & path)
-        If args.Length > 3 Then manager.LinkFileName = args(3)
+        manager.LinkFileName = If(args.Length > 3, args(3), "")
         manager.ShowDialog()
         Console.WriteLine("action: " & manager.action.ToString())
         If manager.action = BelveVo.MSRvtLinkManager.Actions.ImportFiletoNewModel Then

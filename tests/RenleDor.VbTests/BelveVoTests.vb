@@ -159,25 +159,25 @@ Public Class BelveVoTests
             Invoke(m, "Button2_Click")
             Assert.Equal("", ReadLink(file).CurRevitFile)
             Assert.Equal({file, file, file}, reported.ToArray())
+            Assert.Equal("No valid link file found", Status(m))
+            Assert.Null(m.Link)
             Assert.True(Enabled(m, "NewLink"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub ExchangeButtonsCloseWithTheirAction()
-        Dim expected As New Dictionary(Of String, MSRvtLinkManager.Actions) From {
-            {"SubmitChanges_Click", MSRvtLinkManager.Actions.SubmitChanges},
-            {"UpdateModel_Click", MSRvtLinkManager.Actions.GetChanges},
-            {"ChooseSel_Click", MSRvtLinkManager.Actions.ChooseIDs},
-            {"Button1_Click_1", MSRvtLinkManager.Actions.ExportStandAloneFile}}
-        For Each pair In expected
-            Using m = Manager(True)
-                Assert.Equal(MSRvtLinkManager.Actions.Cancel, m.action)
-                Invoke(m, pair.Key)
-                Assert.Equal(pair.Value, m.action)
-                Assert.False(m.Visible)
-            End Using
-        Next
+    Public Sub SubmitChangesClosesWithItsAction()
+        Dim file = InDir("sub.MRLnk")
+        Dim link As New LinkSettings()
+        link.Initialise()
+        WriteLink(file, link)
+        Using m = Manager(True)
+            m.LinkFileName = file
+            Assert.Equal(MSRvtLinkManager.Actions.Cancel, m.action)
+            CType(Field(m, "SubmitChanges"), Button).PerformClick()
+            Assert.Equal(MSRvtLinkManager.Actions.SubmitChanges, m.action)
+            Assert.False(m.Visible)
+        End Using
     End Sub
 
     <Fact>

@@ -7,6 +7,13 @@ Public Class HomeButtonTests
         target.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
     End Sub
 
+    ''' <summary>Paints the control on a bitmap of its size, as a repaint does.</summary>
+    Private Shared Sub Paint(ctl As HomeButton.HomeButton)
+        Using bmp As New Bitmap(95, 65), g = Graphics.FromImage(bmp)
+            Raise(ctl, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 95, 65)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ClickRaisesHomeAndHoverHighlights()
         Using ctl As New HomeButton.HomeButton()
@@ -17,7 +24,10 @@ Public Class HomeButtonTests
             Raise(button, "OnClick", EventArgs.Empty)
             Assert.Equal({HomeButton.HomeButton.DisplayView.Home}, seen.ToArray())
 
+            Assert.Equal(Color.Gray, button.BackColor)
             Raise(button, "OnMouseEnter", EventArgs.Empty)
+            ' A repaint while the pointer is over the button keeps the red.
+            Paint(ctl)
             Assert.Equal(Color.Red, button.BackColor)
             Raise(button, "OnMouseLeave", EventArgs.Empty)
             Assert.Equal(Color.Gray, button.BackColor)
@@ -26,8 +36,8 @@ Public Class HomeButtonTests
 
     <Fact>
     Public Sub PaintClipsToTheHouseAndSizesTheButton()
-        Using ctl As New HomeButton.HomeButton(), bmp As New Bitmap(95, 65), g = Graphics.FromImage(bmp)
-            Raise(ctl, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 95, 65)))
+        Using ctl As New HomeButton.HomeButton()
+            Paint(ctl)
             Dim button = ctl.Controls(0)
             Assert.Equal(New Rectangle(0, 0, 26, 26), button.Bounds)
             ' Inside the walls, beside the roof and outside the house.

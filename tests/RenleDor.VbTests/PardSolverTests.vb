@@ -5,9 +5,12 @@ Public Class PardSolverTests
 
     Private Shared ReadOnly Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "RenleDor")
 
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+    End Sub
+
     ''' <summary>Writes the upper triangle of a symmetric matrix in one-based compressed rows, and the right-hand side.</summary>
     Private Shared Sub WriteSystem(upper(,) As Double, rhs() As Double)
-        Directory.CreateDirectory(Folder)
         Dim n = rhs.Length
         Dim ia As New List(Of Integer) From {1}, ja As New List(Of Integer), values As New List(Of Double)
         For i = 0 To n - 1
