@@ -1,5 +1,4 @@
 using System.IO;
-using System.Windows.Forms;
 using Word = Microsoft.Office.Interop.Word;
 
 namespace LordaTia
@@ -9,25 +8,11 @@ namespace LordaTia
     {
         /// <summary>
         /// Puts the logo into the page header in place of the one there: the picture file that the
-        /// RenleDor program stored in the registry, or, when askUser is set, one the user chooses,
-        /// which is then stored.
+        /// RenleDor program stored in the registry.
         /// </summary>
         public static void changeLogo(bool askUser)
         {
             string path = Registry.getRegistryValue("Settings08", "Logo", "");
-            if (askUser)
-            {
-                using (OpenFileDialog dialog = new OpenFileDialog())
-                {
-                    dialog.Filter = "Pictures (*.bmp;*.png;*.jpg)|*.bmp;*.png;*.jpg|All files (*.*)|*.*";
-                    if (dialog.ShowDialog() != DialogResult.OK)
-                    {
-                        return;
-                    }
-                    path = dialog.FileName;
-                }
-                new Registry().setRegistryValue("Settings08", "Logo", path);
-            }
             if (!File.Exists(path))
             {
                 return;

@@ -9,9 +9,10 @@ namespace PowerPadHost
 {
     /// <summary>
     /// Does Word's part for the PowerPad customization: opens the document file given (or starts a
-    /// new one), and hosts the service at the address given second, if any, creates ThisDocument and runs its Startup, which hosts the RenleDor service; when
-    /// stopped (Ctrl+C or a line on standard input), runs Shutdown and saves the document to the
-    /// file. As in Word, the document's work runs on a thread with a message loop.
+    /// new one), creates ThisDocument and runs its Startup, which hosts the RenleDor service (at
+    /// the address given second, if any); when stopped (Ctrl+C or a line on standard input), runs
+    /// Shutdown and saves the document to the file. As in Word, the document's work runs on a
+    /// thread with a message loop.
     /// </summary>
     public class Program
     {

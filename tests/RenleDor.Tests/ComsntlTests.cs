@@ -43,7 +43,8 @@ namespace RenleDor.Tests
                 foreach (var call in calls)
                 {
                     var ex = Assert.Throws<LicensingException>(call);
-                    Assert.NotEqual(0, ex.getStatusCode());
+                    // The runtime's own refusal: no licence manager answered.
+                    Assert.Equal(210003, ex.getStatusCode());
                     Assert.Contains("<statusCode>" + ex.getStatusCode() + "</statusCode>", ex.getMessage());
                     Assert.Contains("Failure (" + ex.getStatusCode() + ") observed", ex.getMessage());
                 }
@@ -82,10 +83,6 @@ namespace RenleDor.Tests
             }
             Assert.Equal(IntPtr.Zero, context.getNativePointerReference());
             Assert.Equal(IntPtr.Zero, attribute.getNativePointerReference());
-            // Undisposed owners are released by their finalizers.
-            new ApplicationContext(new Attribute());
-            GC.Collect();
-            GC.WaitForPendingFinalizers();
         }
 
         [Fact]

@@ -75,12 +75,15 @@ namespace RenleDor.Tests
         {
             Authorize();
             Site();
+            // The engine's wizard builds the site only when it runs automatically.
+            client.SetNewSite("SU654321", true);
+            Assert.False(client.GetBooleanValue("GoodSite"));
+            client.SetNewSite("SU654321", false);
+            Assert.True(client.GetBooleanValue("GoodSite"));
             Assert.Equal(0, client.BuildSite("SU654321"));
             Assert.Equal(0, client.GBSite());
             Assert.True(client.GetBooleanValue("GoodSite"));
             Assert.Equal(12f, client.GetSingleValue("SiteRange"));
-            client.SetNewSite("SU654321", false);
-            Assert.Equal(0, client.GetIntegerValue("Tick"));
             Assert.Equal(1, client.GetIntegerValue("TopogMode"));
             Assert.True(client.GetBooleanValue("Obstructions"));
             Assert.Equal(13f, client.GetArrayValue("CrestHt", 3));

@@ -122,9 +122,11 @@ namespace RenleDor.Tests
         public void UiCultureComesFromTheRegistryAndRevitStringsNeedRevit()
         {
             CultureInfo before = Thread.CurrentThread.CurrentUICulture;
+            RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\Autodesk\Revit\Norbevia Link 2008");
+            object earlier = key.GetValue("CultureId");
             try
             {
-                Registry.LocalMachine.CreateSubKey(@"Software\Autodesk\Revit\Norbevia Link 2008").SetValue("CultureId", 1036);
+                key.SetValue("CultureId", 1036);
                 Assert.True(LocalizationUtilities.setUICulturePerRegistrySetting());
                 Assert.Equal("fr-FR", Thread.CurrentThread.CurrentUICulture.Name);
                 LocalizationUtilities.initializeRevitString();
@@ -134,6 +136,11 @@ namespace RenleDor.Tests
             finally
             {
                 Thread.CurrentThread.CurrentUICulture = before;
+                if (earlier == null)
+                    key.DeleteValue("CultureId");
+                else
+                    key.SetValue("CultureId", earlier);
+                key.Close();
             }
         }
     }
