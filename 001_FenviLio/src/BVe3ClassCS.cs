@@ -957,6 +957,7 @@ namespace FenviLio
         public void SetNewSite(string SiteID, bool ManualWiz)
         {
             //Implementation of IBVe3Class.SetNewSite
+            Bve3Xfrm_BVe3X1.SiteID = SiteID;
             Bve3Xfrm_BVe3X1.AutoWizard = !ManualWiz;
             Bve3Xfrm_BVe3X1.Wizard();
 

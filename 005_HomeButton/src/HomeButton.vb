@@ -74,9 +74,14 @@ Public Class HomeButton
         myPath.AddPolygon(verts)
         myPath.CloseFigure()
         Dim MyRegion As Region = New Region(myPath)
+        myPath.Dispose()
         ' Clips the whole 95x65 control to the house shape, so the area outside it shows what lies
-        ' behind.
+        ' behind. The region it replaces is released here.
+        Dim oldRegion As Region = Me.Region
         Me.Region = MyRegion
+        If oldRegion IsNot Nothing Then oldRegion.Dispose()
+
+        MyBase.OnPaint(e)
 
     End Sub
 
@@ -91,7 +96,10 @@ Public Class HomeButton
         myPath.AddPolygon(verts)
         myPath.CloseFigure()
         Dim MyRegion As Region = New Region(myPath)
+        myPath.Dispose()
+        Dim oldRegion As Region = btnHome.Region
         btnHome.Region = MyRegion
+        If oldRegion IsNot Nothing Then oldRegion.Dispose()
 
         'There might be button only region at top left (?)
         'this would upset clickability of button

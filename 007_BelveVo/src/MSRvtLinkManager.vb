@@ -83,8 +83,14 @@ Public Class MSRvtLinkManager
 
             Dim newLinkFileName As String = OpenFileDialog1.FileName
             ' The candidate file is loaded only to inspect its recorded connection. mLink is not
-            ' replaced until the user agrees.
-            Dim tlink As LinkSettings = LoadSoapData(newLinkFileName)
+            ' replaced until the user agrees. A file that is not a link file is refused here.
+            Dim tlink As LinkSettings
+            Try
+                tlink = LoadSoapData(newLinkFileName)
+            Catch ex As InvalidOperationException
+                TextBox1.Text = newLinkFileName.Trim & " is not a valid link file or is missing"
+                Exit Sub
+            End Try
             ' Defaults to Yes, so there is no prompt when the file names no model on this side or
             ' names this same model.
             Dim result As DialogResult = Windows.Forms.DialogResult.Yes
@@ -98,9 +104,10 @@ Public Class MSRvtLinkManager
                 End If
             End If
             If result = Windows.Forms.DialogResult.Yes Then
-                ' The LinkFileName setter loads mLink from the file and checks its version. The
-                ' lines after this rely on mLink having been reloaded.
+                ' The LinkFileName setter loads mLink from the file and checks its version. A file
+                ' it rejects leaves no link and its message stands; nothing is stamped or saved.
                 LinkFileName = newLinkFileName
+                If mLink Is Nothing Then Exit Sub
                 mInitalPath = Path.GetDirectoryName(newLinkFileName)
                 If FromRevit Then
                     mLink.CurRevitFile = RevitFileName
@@ -180,6 +187,11 @@ Public Class MSRvtLinkManager
                 TextBox1.Text = value.Trim & " is not a valid link file or is missing"
 
             End If
+            If Not ValidLink Then
+                ' A rejected file leaves no link, so the label and later saves do not reach it.
+                mLinkFileName = ""
+                mLink = Nothing
+            End If
             ' The buttons follow the link state. With a valid link only Remove and the exchange
             ' group are available. With no link only New and Connect are available.
             Panel1.Enabled = ValidLink And Not NewFile
@@ -250,10 +262,10 @@ Public Class MSRvtLinkManager
     ''' </summary>
     Sub SaveSoapData(ByVal o As LinkSettings)
 
-        If o Is Nothing Then Exit Sub
+        If o Is Nothing OrElse String.IsNullOrEmpty(mLinkFileName) Then Exit Sub
 
         'Write string to file
-        If o.SelectedIds Is Nothing OrElse o.SelectedIds.Length = 1 Then
+        If o.SelectedIds Is Nothing OrElse o.SelectedIds.Length = 0 Then
             RadioButton1.Checked = True
         End If
 
@@ -268,18 +280,18 @@ Public Class MSRvtLinkManager
     End Sub
 
     ''' <summary>
-    ''' The file is opened read-only. XmlSerializer throws on malformed content rather than
-    ''' returning Nothing.
+    ''' The file is opened read-only and closed again even when XmlSerializer throws on
+    ''' malformed content rather than returning Nothing.
     ''' </summary>
     Function LoadSoapData(ByVal lnkfile As String) As LinkSettings
         Dim o As LinkSettings
-        Dim file As System.IO.FileStream = New System.IO.FileStream(lnkfile, FileMode.Open, System.IO.FileAccess.Read)
+        Using file As System.IO.FileStream = New System.IO.FileStream(lnkfile, FileMode.Open, System.IO.FileAccess.Read)
 
-        Dim newLnk As New LinkSettings
+            Dim newLnk As New LinkSettings
 
-        Dim reader As New System.Xml.Serialization.XmlSerializer(newLnk.GetType())
-        o = reader.Deserialize(file)
-        file.Close()
+            Dim reader As New System.Xml.Serialization.XmlSerializer(newLnk.GetType())
+            o = reader.Deserialize(file)
+        End Using
         Return o
     End Function
 
@@ -398,20 +410,22 @@ Public Class MSRvtLinkManager
         Lines = FileText.Split(vbCr + New String(vbLf.ToCharArray))
         FileVerNo = 0
         ' The version is taken from the line after the "*VERSION" marker, with dots stripped. For
-        ' example, "15.02.01" becomes 150201. Integer.Parse throws if that line is not numeric.
+        ' example, "15.02.01" becomes 150201. A line that is not numeric, or a missing one, leaves 0.
         For i = 0 To Lines.Length - 1
             If Lines(i).Trim = "*VERSION" Then
                 If Not Lines(i).Contains(".") Then
                     i = i + 1
                 End If
+                If i = Lines.Length Then Exit For
                 Dim verline As String
                 verline = Lines(i).Replace(".", "")
-                FileVerNo = Integer.Parse(verline)
+                Integer.TryParse(verline, FileVerNo)
                 Exit For
             End If
         Next
         Reader.Close()
-        ' A file with no "*VERSION" marker leaves FileVerNo at 0, so it never matches.
+        ' A file with no "*VERSION" marker, or no version after it, leaves FileVerNo at 0, so it
+        ' never matches.
         Return FileVerNo = CurFileVerNo
     End Function
 

@@ -36,9 +36,11 @@ namespace CalsaVex
         {
             // CreateSubKey opens the key or creates it, and the value falls back to an empty
             // string when it is absent.
-            RegistryKey reg = Registry.CurrentUser.CreateSubKey(@"Software\RenleDor\Licence");
-            string d = string.Empty;
-            return reg.GetValue("RMSContactServer", d).ToString();
+            using (RegistryKey reg = Registry.CurrentUser.CreateSubKey(@"Software\RenleDor\Licence"))
+            {
+                string d = string.Empty;
+                return reg.GetValue("RMSContactServer", d).ToString();
+            }
         }
 
         private void PopulateTree()
@@ -55,7 +57,8 @@ namespace CalsaVex
                 foreach (CloudFeature cloudFeature in licencedFeatures.OrderBy(x => x.DisplayOrder))
                 {
                     string nodeName = cloudFeature.Version == "1" ? cloudFeature.Name : string.Format("{0} {1}", cloudFeature.Name, cloudFeature.Version);
-                    treeViewLicence.Nodes[0].Nodes.Add(nodeName, nodeName, 0, 0);
+                    // The node keeps its feature, as a name may itself hold spaces.
+                    treeViewLicence.Nodes[0].Nodes.Add(nodeName, nodeName, 0, 0).Tag = cloudFeature;
                 }
                 
                 // The dictionary is rebuilt on every populate. GetClients must run after the
@@ -169,10 +172,10 @@ namespace CalsaVex
                 gbFeatureInfo.BringToFront();
                 gbFeatureInfo.Location = new System.Drawing.Point(treeViewLicence.Location.X + treeViewLicence.Width + 20, treeViewLicence.Location.Y);
 
-                string[] featureInfo = e.Node.Text.Split(' ');
+                CloudFeature feature = (CloudFeature)e.Node.Tag;
 
-                string featureName = featureInfo[0];
-                string featureVersion =  featureInfo.Length > 1 ? featureInfo[1] : "1";
+                string featureName = feature.Name;
+                string featureVersion = feature.Version;
 
                 var cloudFeature = licencedFeatures.FirstOrDefault(x => x.Name == featureName && x.Version == featureVersion);
 
@@ -255,9 +258,9 @@ namespace CalsaVex
         {
             foreach (TreeNode node in treeViewLicence.Nodes[0].Nodes)
             {
-                string[] featureInfo = node.Text.Split(' ');
-                string featureName = featureInfo[0];
-                string featureVersion = featureInfo.Length > 1 ? featureInfo[1] : "1";
+                CloudFeature feature = (CloudFeature)node.Tag;
+                string featureName = feature.Name;
+                string featureVersion = feature.Version;
                 int err = 0;
                 int index = 0;
                 // Client indices are read per feature until the library throws. The status code is

@@ -67,7 +67,8 @@ namespace OLEDB2SQLCE
                     foreach (string strTable in ary)
                     {
                         // Each table fails on its own: an exception is logged and counted, and the
-                        // loop moves on to the next table.
+                        // loop moves on to the next table. Its command is released either way.
+                        SqlCeCommand command = null;
                         try
                         {
                             string oleDBTable = strTable;
@@ -80,7 +81,6 @@ namespace OLEDB2SQLCE
                             }
 
 
-                            SqlCeCommand command;
                             command = SQLConnection.CreateCommand();
                             strLog.Add("Table " + oleDBTable);
                             // The target is emptied before any row is read from Access. If a later
@@ -234,6 +234,11 @@ namespace OLEDB2SQLCE
                             strLog.Add(ex.Message + "\n" + ex.StackTrace);
                             errorCount++;
                         }                      
+                        finally
+                        {
+                            if (command != null)
+                                command.Dispose();
+                        }
                     }
 
                     MDBConnection.Close();

@@ -104,8 +104,8 @@ namespace LordaTia
             myIdentifiers.Add("~ALPHA", "Α");
             //beta(β)
             myIdentifiers.Add("~BETA", "Β");
-            //chi(φ)
-            myIdentifiers.Add("~CHI", "Φ");
+            //chi(χ)
+            myIdentifiers.Add("~CHI", "Χ");
             //delta(δ)
             myIdentifiers.Add("~DELTA", "Δ");
             //epsilon(ε)
@@ -147,7 +147,7 @@ namespace LordaTia
             //Omega
             myIdentifiers.Add("~OMEGA", "Ω");
             //xi(ξ)
-            myIdentifiers.Add("~XI", "Χ");
+            myIdentifiers.Add("~XI", "Ξ");
             //psi(ψ)
             myIdentifiers.Add("~PSI", "Ψ");
             //zeta(ζ)

@@ -91,7 +91,7 @@ namespace LordaTia
                     }
 
                     lastText = text.Substring(index + 1);
-                    lastText = text;
+                    text = lastText;
                     endIndex = text.IndexOf("#");
                     text = text.Substring(0, endIndex);
 
@@ -558,11 +558,10 @@ namespace LordaTia
         {
             int selectionStart = Selection.GetSelection().Start;
             int selectionEnd = selectionStart + symbol.Length;
-                             
-            Selection.GetSelection().Font.Name = "Symbol";
 
             this.myRange = Globals.ThisDocument.Application.ActiveDocument.Range(selectionStart, selectionStart);
             myRange.Text = symbol;
+            myRange.Font.Name = "Symbol";
             // The cursor goes past the inserted symbol by its length in characters.
             Selection.GetSelection().Start = selectionEnd;
         }

@@ -88,9 +88,10 @@ namespace LordaTia
         {
             // CreateSubKey opens the key or creates it, so a missing key does not fail here, and a
             // missing value yields the supplied default.
-            RegistryKey rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\RenleDor\\" + key);
-
-            return rk.GetValue(value, defaultValue).ToString();
+            using (RegistryKey rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\RenleDor\\" + key))
+            {
+                return rk.GetValue(value, defaultValue).ToString();
+            }
 
         }
 
@@ -222,8 +223,10 @@ namespace LordaTia
             // Null or empty values are never written, so any value already stored stays in place.
             if (!String.IsNullOrEmpty(value))
             {
-                RegistryKey rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\RenleDor\\" + keyName);
-                rk.SetValue(valueName, value);
+                using (RegistryKey rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\RenleDor\\" + keyName))
+                {
+                    rk.SetValue(valueName, value);
+                }
             }
         }
 
@@ -235,7 +238,7 @@ namespace LordaTia
 
             for (int i = 0; i < 8; i++)
             {
-                int cInt = rnd.Next(0, 15);
+                int cInt = rnd.Next(0, 16);
 
                 // Each number becomes one uppercase hexadecimal digit, so eight passes give an
                 // eight-character string.

@@ -280,11 +280,17 @@ namespace LordaTia
             while (contents[i] != "QE")
             {
                 if (contents[i] == "QS")
+                {
                     tableString = tableString + System.Environment.NewLine;
+                    myColumnPosition = 1;
+                }
                 else if (contents[i] == "QN")
                     tableString += takeTab(lastColumnIndex);
                 else if (contents[i].Substring(2) == "Total")
+                {
+                    myColumnPosition = 1;
                     tableString = tableString + System.Environment.NewLine + contents[i].Substring(2) + takeTab(lastColumnIndex);
+                }
                 else if (contents[i].Substring(0, 2) == "QP")
                     tableString = tableString + contents[i].Substring(2) + takeTab(lastColumnIndex);
                 i++;
@@ -391,7 +397,7 @@ namespace LordaTia
             try
             {
                 Microsoft.Office.Interop.Word.Tables tables = Selection.get().Document.Tables;
-                for (int t = start; t < tables.Count; t++)
+                for (int t = start; t <= tables.Count; t++)
                 {
                     // Only tables of four columns or fewer are handled, matching the four widths
                     // in max.

@@ -219,7 +219,9 @@ namespace LordaTia
             //If not saved before, show save as e since.SaveAs() will not work if file doesn't exist
             if (Globals.ThisDocument.FullName == Globals.ThisDocument.Name)
             {
-                (Globals.ThisDocument.Application as Microsoft.Office.Interop.Word.Application).Dialogs[Microsoft.Office.Interop.Word.WdWordDialog.wdDialogFileSaveAs].Show();
+                // -1 is OK; a cancelled Save As leaves the document as it is, unsaved and open.
+                if ((Globals.ThisDocument.Application as Microsoft.Office.Interop.Word.Application).Dialogs[Microsoft.Office.Interop.Word.WdWordDialog.wdDialogFileSaveAs].Show() != -1)
+                    return;
             }
 
             // SaveAs2 takes every argument by reference as an object, so each value needs its own
@@ -230,7 +232,8 @@ namespace LordaTia
             // Read after the Save As dialog, so a first save uses the path the user just chose.
             object filename = Globals.ThisDocument.FullName;
             object lineending = Microsoft.Office.Interop.Word.WdLineEndingType.wdCRLF;
-            object formattype = Microsoft.Office.Interop.Word.WdSaveFormat.wdFormatDocument;
+            // The document keeps the file format it has, so its extension still fits.
+            object formattype = Globals.ThisDocument.SaveFormat;
             object compatibiltyMode = Microsoft.Office.Interop.Word.WdCompatibilityMode.wdCurrent;
             object encoding = Microsoft.Office.Core.MsoEncoding.msoEncodingAutoDetect;
             Globals.ThisDocument.SaveAs2(ref filename, ref formattype,

@@ -28,7 +28,7 @@ namespace Revit.MS
         #region Update Model Data
         /// <summary>
         /// Like the node diff, but it also pulls elements that belong to split members into
-        /// splitMemList. This method empties m_OrigMSList.
+        /// splitMemList. m_OrigMSList is left as it was read.
         /// </summary>
         public ArrayList DiffOfOrigAndRevisedElementMS(ref Hashtable memberList, out ArrayList splitMemList)
         {            
@@ -41,7 +41,7 @@ namespace Revit.MS
             ArrayList jList = new ArrayList();
 
             // Hashtable of the original elements
-            Hashtable copiedHash = this.m_OrigMSList;
+            Hashtable copiedHash = (Hashtable)this.m_OrigMSList.Clone();
 
             // Revised Hashtable
             Hashtable revisedHash = new Hashtable();  
@@ -255,10 +255,13 @@ namespace Revit.MS
             currentElement.iMAT = Int32.Parse(iAttrArr[2].ToString().Trim());
             currentElement.iPRO = Int32.Parse(iAttrArr[3].ToString().Trim());
 
-            // This runs for every type, so for FLOOR and WALL it overwrites the vertex count set
-            // above with field 5.
-            currentElement.iN1 = Int32.Parse(iAttrArr[5].ToString().Trim());
-            currentElement.iN2 = Int32.Parse(iAttrArr[4].ToString().Trim());
+            // Line members take their nodes here; FLOOR and WALL keep the vertex count set above,
+            // as the revised reader does.
+            if (currentElement.type <= ElementType.TRUSS)
+            {
+                currentElement.iN1 = Int32.Parse(iAttrArr[5].ToString().Trim());
+                currentElement.iN2 = Int32.Parse(iAttrArr[4].ToString().Trim());
+            }
 
             // Only for types ordered at or before TRUSS is the angle read from field 6.
             if (currentElement.type <= ElementType.TRUSS)
@@ -356,8 +359,10 @@ namespace Revit.MS
             currentElement.iMAT = Int32.Parse(iAttrArr[2].ToString().Trim());
             currentElement.iPRO = Int32.Parse(iAttrArr[3].ToString().Trim());
 
-            // Unlike the original reader, this parses field 6 as the angle for every type.
-            currentElement.angle = Double.Parse(iAttrArr[6].ToString().Trim());
+            // As in the original reader, field 6 is the angle only for types up to TRUSS; for
+            // FLOOR and WALL it is the sub-division width.
+            if (currentElement.type <= ElementType.TRUSS)
+                currentElement.angle = Double.Parse(iAttrArr[6].ToString().Trim());
             
             origiArraylist.Add(currentElement);
 

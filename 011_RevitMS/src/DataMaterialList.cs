@@ -19,8 +19,8 @@ namespace Revit.MS
 
         #region Update Model Data
         /// <summary>
-        /// No deep copy is taken here; matched and leftover entries are removed from m_OrigMSList
-        /// itself, so the original table is empty after a full match.
+        /// No deep copy is taken here; matched entries are removed from a copy of m_OrigMSList, so
+        /// the original table stays whole.
         /// </summary>
         public ArrayList DiffOfOrigAndRevisedMaterialMS()
         {            
@@ -28,7 +28,7 @@ namespace Revit.MS
             ArrayList iList = new ArrayList();
 
             // Hashtable of the original materials
-            Hashtable copiedHash = this.m_OrigMSList;
+            Hashtable copiedHash = (Hashtable)this.m_OrigMSList.Clone();
 
             for (int i = 0; i < m_RevisedMSList.Count; i++)
             {

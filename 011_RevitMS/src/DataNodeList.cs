@@ -25,16 +25,15 @@ namespace Revit.MS
         /// </summary>
         public ArrayList DiffOfOrigAndRevisedNodeMS()
         {            
-            // The deep copy must be taken first, because the loop below removes matched entries
-            // from m_OrigMSList itself, and the copy is the only full set of originals left
-            // afterwards.
+            // The deep copy is taken first; the loop below removes matched entries from a copy of
+            // m_OrigMSList, so the originals stay whole for a later diff.
             this.DeepCopy();
 
             // List which is composed of classes nodes
             ArrayList iList = new ArrayList();
 
             // Hashtable of the original nodes
-            Hashtable copiedHash = this.m_OrigMSList;
+            Hashtable copiedHash = (Hashtable)this.m_OrigMSList.Clone();
 
             for (int i = 0; i < m_RevisedMSList.Count; i++)
             {

@@ -421,8 +421,8 @@ namespace Revit.MS
 			n = m_cmdData[new Element(0, type, 0, 0, iN1, iN2, angle, Cord)];
 			if (n == null)
 			{
-				// If the first lookup fails, it is repeated with the node order swapped.
-				n = m_cmdData[new Element(0, type, 0, 0, iN2, iN1, angle, Cord)];
+				// If the first lookup fails, it is repeated with the ends swapped.
+				n = m_cmdData[new Element(0, type, 0, 0, iN2, iN1, angle, new double[] { Cord[3], Cord[4], Cord[5], Cord[0], Cord[1], Cord[2] })];
 				if (n == null)
 					return -1;
 			}

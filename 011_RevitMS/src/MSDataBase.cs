@@ -45,7 +45,8 @@ namespace Revit.MS
         #region Read MGT File
         /// <summary>
         /// Scans for the line that starts with m_cmdName and parses every following row until the
-        /// next line that starts with "*". Blank lines and lines starting with ";" are skipped.
+        /// next line that starts with "*". Blank lines and lines starting with ";" are skipped. A
+        /// row that cannot be parsed is printed and its exception goes on to the caller.
         /// </summary>
         public Hashtable ReadOriginalMSCmd(ref string[] strArr)
         {
@@ -84,6 +85,7 @@ namespace Revit.MS
             {
                 ex.ToString();
                 Console.WriteLine(ex);
+                throw;
             }
             return m_OrigMSList;
         }
@@ -128,6 +130,7 @@ namespace Revit.MS
             {
                 ex.ToString();
                 Console.WriteLine(ex);
+                throw;
             }
 
             return m_RevisedMSList;

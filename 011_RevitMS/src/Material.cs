@@ -117,12 +117,10 @@ namespace Revit.MS
 			this.fy = mat.fy;
 			this.fc = mat.fc;
 		
-			Plast = "";
-			tUnit = 'C';
-			// The copy always gets dataOption 1 and default Plast, tUnit and flag, whatever the
-			// source had.
-			dataOption = 1;
-			m_flag = MemberStatus.Original;
+			Plast = mat.Plast;
+			tUnit = mat.tUnit;
+			dataOption = mat.dataOption;
+			m_flag = mat.m_flag;
 		}
 
 		#region IComparable Members

@@ -147,7 +147,7 @@ namespace Microsoft.Office.Interop.Word
     public enum WdAutoFitBehavior { wdAutoFitFixed, wdAutoFitContent, wdAutoFitWindow }
     public enum WdWordDialog { wdDialogInsertPicture = 163, wdDialogFileSaveAs = 84 }
     public enum WdSaveOptions { wdDoNotSaveChanges = 0, wdSaveChanges = -1, wdPromptToSaveChanges = -2 }
-    public enum WdSaveFormat { wdFormatDocument = 0 }
+    public enum WdSaveFormat { wdFormatDocumentDefault = 16 }
     public enum WdLineEndingType { wdCRLF = 0 }
     public enum WdCompatibilityMode { wdCurrent = 65535 }
     public enum WdColor { wdColorAutomatic = -16777216, wdColorGray05 = 15987699, wdColorGray = 8421504 }

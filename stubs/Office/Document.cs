@@ -142,6 +142,9 @@ namespace Microsoft.Office.Interop.Word
         public string Name { get { return System.IO.Path.GetFileName(FullName); } }
         public bool Saved { get; internal set; }
 
+        /// <summary>The file format last saved in; Word's default until then.</summary>
+        public int SaveFormat { get; private set; } = (int)WdSaveFormat.wdFormatDocumentDefault;
+
         public object CustomDocumentProperties { get { return Properties; } }
 
         public Range Content { get { return new Range(Main, 0, Main.Length); } }
@@ -168,6 +171,8 @@ namespace Microsoft.Office.Interop.Word
             ref object InsertLineBreaks, ref object AllowSubstitutions, ref object LineEnding, ref object AddBiDiMarks,
             ref object CompatibilityMode)
         {
+            if (FileFormat is int || FileFormat is WdSaveFormat)
+                SaveFormat = Convert.ToInt32(FileFormat);
             SaveAs2((string)FileName);
         }
 

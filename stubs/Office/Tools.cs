@@ -85,6 +85,7 @@ namespace Microsoft.Office.Tools.Word
         public global::Microsoft.Office.Interop.Word.Application Application { get; private set; }
         public string FullName { get { return document.FullName; } }
         public string Name { get { return document.Name; } }
+        public int SaveFormat { get { return document.SaveFormat; } }
 
         public event EventHandler Startup;
         public event EventHandler Shutdown;

@@ -63,20 +63,23 @@ namespace RenleDor.Tests
             {
                 form.Show();
                 var tree = Tree(form);
-                var root = tree.Nodes.Add("root", "Licence Server", 1, 1);
-                var featureNode = root.Nodes.Add("PowerPad plus", "PowerPad plus", 0, 0);
-                var clientNode = featureNode.Nodes.Add("PowerPad plusann1", "ann", 2, 2);
+                // A feature name may hold a space.
                 form.licencedFeatures = new List<CloudFeature>
                 {
-                    new CloudFeature("PowerPad", "plus", "E-7")
+                    new CloudFeature("Power Pad", "plus", "E-7")
                     {
                         TotalSeats = "5", SeatsInUse = "2", SeatsCheckedOut = "1",
                         FeatureActivationDate = "86400", FeatureExpiryDate = "16725225600", LeaseExpiryDate = "0"
                     }
                 };
+                Assert.Empty(AnsweringMessageBoxes(() => Call(form, "PopulateTree")));
+                var root = tree.Nodes[0];
+                var featureNode = root.Nodes[0];
+                Assert.Equal("Power Pad plus", featureNode.Text);
+                var clientNode = featureNode.Nodes.Add("Power Pad plusann1", "ann", 2, 2);
                 form.activeSessions = new Dictionary<string, Client>
                 {
-                    { "PowerPad plusann1", new Client { UserName = "ann", Hostname = "bench", FeatureCheckedOut = "1", EndTime = "3600" } }
+                    { "Power Pad plusann1", new Client { UserName = "ann", Hostname = "bench", FeatureCheckedOut = "1", EndTime = "3600" } }
                 };
 
                 Call(form, "expandAllToolStripMenuItem_Click", form, EventArgs.Empty);

@@ -77,6 +77,7 @@ namespace RenleDor.Tests
             Site();
             // The engine's wizard builds the site only when it runs automatically.
             client.SetNewSite("SU654321", true);
+            Assert.Equal("SU654321", client.GetStringValue("SiteID"));
             Assert.False(client.GetBooleanValue("GoodSite"));
             client.SetNewSite("SU654321", false);
             Assert.True(client.GetBooleanValue("GoodSite"));

@@ -131,11 +131,11 @@ namespace RenleDor.Tests
                 Assert.Contains("body:\nKept text\n", File.ReadAllText(powerPad.file));
                 powerPad.Stop();
             }
-            // A document never saved is saved under its own name, the Save As dialog answering nothing.
+            // A document never saved stays as it is when its Save As dialog is cancelled.
             using (var powerPad = new PowerPadProcess(null))
             {
                 powerPad.Client.WordActions();
-                Assert.True(File.Exists(Path.Combine(powerPad.WorkingFolder, "Document1")));
+                Assert.False(File.Exists(Path.Combine(powerPad.WorkingFolder, "Document1")));
                 powerPad.Stop();
             }
         }

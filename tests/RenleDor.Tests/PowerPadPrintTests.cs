@@ -34,7 +34,7 @@ namespace RenleDor.Tests
                 "AWind loading to BS 6399 - part 2", "BSite data", "1Basic wind speed", "2V_b", "8= 22.0", "Dsup", "FSigma",
                 "ABeam design", "CHeading ~Deg", "1Load", "2w", "3= 5 kN/m2", "EBold line", "HHeading H", "IHeading I", "JHeading J",
                 "KMatrix 1 2", "L4200 secured", "MCourier text", "NWingding", "Ssubscript", "X6900x_1^2", "next", "skipped",
-                "TCol A\tCol B", "T1\t2", "W" + picture, "GSigma", "I~a ~Alpha ~ALPHA m2 ®",
+                "TCol A\tCol B", "T1\t2", "W" + picture, "GSigma", "I~a ~Alpha ~ALPHA ~XI ~CHI m2 ®",
                 "QH1|-1|-1|0|6|Reactions|0|0|0|0|1|2|3|4|5|6|7|8|9|10|11|12", "QP1", "QPa", "QPb", "QPc", "QPd", "QPe", "QE", "");
             foreach (string expected in new[]
             {
@@ -44,12 +44,17 @@ namespace RenleDor.Tests
                 "«style=PPCourier»  Matrix 1 2\n\t secured\n«style=PPCourier»Courier text\n«font=Wingdings»Wingding\n«sub»subscript\n",
                 "«»x«sub»1«sup»2«» x«sub»1«sup»2«» x«sub»1«sup»2«» \n",
                 "borders=Top,Left,Right,Bottom,Vertical,Horizontal»\n| Col A | Col B |\n| 1 | 2 |\n«/table»\n «picture=" + picture + "»",
-                "«style=PPHeading2»α α Α m² \n",
+                "«style=PPHeading2»α α Α Ξ Χ m² \n",
                 "*Reactions |\n| *Node | «span=3»*Directional Reactions (kN) | «span=3»*Moment Reactions (kNm) |",
             })
                 Assert.Contains(expected, printed.Replace("«shade=Gray05»«valign=center»«align=center»«b»", "*"));
             Assert.DoesNotContain("skipped", printed);
 
+            // Each pair of hashes makes its own text bold.
+            Assert.Contains("| Span «b»one«» of «b»two | L |", Print("RenleDor export", "ABeam", "1Span #one# of #two#", "2L", "3= 5 m", ""));
+            // A QS line or a Total line starts a row before the last one is full.
+            Assert.Contains("| 1 | a |  |  |  |  |  |\n| 2 | b |  |  |  |  |  |\n| Total | 9 | x | x | x | x | x |\n| 3 |",
+                Print("RenleDor export", "QH1|-1|-1|0|6|Reactions|0|0|0|0|1|2|3|4|5|6|7|8|9|10|11|12", "QP1", "QPa", "QS", "QP2", "QPb", "QPTotal", "QP9", "QPx", "QPx", "QPx", "QPx", "QPx", "QP3", "QE", ""));
             // The fixed-project marker keeps the registered sign.
             Assert.Contains("Fixed ® kept", Print("RenleDor export", "IO Released   ® Fixed", "IFixed ® kept", ""));
         }

@@ -33,6 +33,7 @@ namespace RenleDor.Tests
             Assert.Equal(-1, elements.addElement(ElementType.BEAM, 1, 3, 5, 6, 0, new double[] { 0, 0, 4, 10, 0, 4 }));
             Assert.Equal(2, elements.addElement(ElementType.WALL, 2, 4, 2, 1, new double[] { 0, 0, 0, 10, 0, 0, 10, 0, 4 }));
             Assert.Equal(1, elements.getElementNumber(ElementType.BEAM, 2, 1, 0, new double[] { 0, 0, 4, 10, 0, 4 }));
+            Assert.Equal(1, elements.getElementNumber(ElementType.BEAM, 2, 1, 0, new double[] { 10, 0, 4, 0, 0, 4 }));
             Assert.Equal(-1, elements.getElementNumber(ElementType.BRACE, 1, 2, 0, new double[] { 0, 0, 4, 10, 0, 4 }));
             var releases = new MSCmdFrameRls("FRAME-RLS", "releases", "; r");
             releases.addFrameRls(1, true, "000011", 0, 0, 0, 0, 0, 0, "000001", 0, 0, 0, 0, 0, 0, "");
@@ -58,7 +59,7 @@ namespace RenleDor.Tests
         }
 
         [Fact]
-        public void ReadsEachBlockUntilAMalformedRow()
+        public void ReadsEachBlockAndFailsOnAMalformedRow()
         {
             string[] original = Data("original.MSR"), revised = Data("revised.RMS");
             var nodes = new DataNodeList();
@@ -73,7 +74,11 @@ namespace RenleDor.Tests
             var wall = (Element)read[4];
             Assert.Equal(ElementType.WALL, wall.type);
             Assert.Equal(new double[] { 0, 0, 0, 6, 0, 0, 6, 0, 3, 0, 0, 3 }, wall.Cord);
-            // Row 7 is malformed: rows before it stay, the floor's vertex lines among them, and row 8 is never read.
+            // Both readers take a plate alike: its vertex count, and no angle from its sub-division width.
+            var revisedWall = elements.ReadRevisedMSCmd(ref original).Cast<Element>().Single(e => e.iEL == 4);
+            Assert.Equal(new[] { 4, 0, 4, 0 }, new[] { wall.iN1, wall.iN2, revisedWall.iN1, revisedWall.iN2 });
+            Assert.Equal(0, revisedWall.angle);
+            // The floor's vertex lines are taken with it.
             ArrayList revisedElements = elements.ReadRevisedMSCmd(ref revised);
             Assert.Equal(new[] { 1, 2, 5, 6 }, revisedElements.Cast<Element>().Select(e => e.iEL));
             Assert.Equal(9, ((Element)revisedElements[3]).Cord.Length);
@@ -92,6 +97,11 @@ namespace RenleDor.Tests
             map.ReadOriginalMSCmd(ref revised);
             Assert.Equal("FLOOR", ((RevitMSElementMap)map.RevitMSMappingList[9003]).m_sMSType);
             Assert.Equal(3, map.RevitMSMappingList.Count);
+
+            // A malformed row fails the read instead of leaving a shortened table.
+            string[] bad = { "*ELEMENT", "   1, BEAM, 1, 1, 1, 2, 0, 0, 0, 0, 1, 1, 1", "   7, BEAM, 1, 1, not-a-number, 2, 0, 0, 0, 0, 1, 1, 1" };
+            Assert.Throws<FormatException>(() => elements.ReadOriginalMSCmd(ref bad));
+            Assert.Throws<FormatException>(() => elements.ReadRevisedMSCmd(ref bad));
         }
 
         [Fact]
@@ -101,21 +111,31 @@ namespace RenleDor.Tests
             var nodes = new DataNodeList();
             nodes.ReadOriginalMSCmd(ref original);
             nodes.ReadRevisedMSCmd(ref revised);
-            Assert.Equal(new[] { "2 Edit", "4 New", "3 Delete" }, nodes.DiffOfOrigAndRevisedNodeMS().Cast<Node>().Select(n => n.iNo + " " + n.Flag));
-
             var materials = new DataMaterialList();
             materials.ReadOriginalMSCmd(ref original);
             materials.ReadRevisedMSCmd(ref revised);
-            Assert.Equal(new[] { "1 Edit", "3 New", "2 Delete" }, materials.DiffOfOrigAndRevisedMaterialMS().Cast<Material>().Select(m => m.iMAT + " " + m.Flag));
+            // A diff leaves the originals whole, so a second one gives the same answer.
+            for (int pass = 0; pass < 2; pass++)
+            {
+                Assert.Equal(new[] { "2 Edit", "4 New", "3 Delete" }, nodes.DiffOfOrigAndRevisedNodeMS().Cast<Node>().Select(n => n.iNo + " " + n.Flag));
+                Assert.Equal(new[] { "1 Edit", "3 New", "2 Delete" }, materials.DiffOfOrigAndRevisedMaterialMS().Cast<Material>().Select(m => m.iMAT + " " + m.Flag));
+            }
+            // A deleted material is reported as it was read.
+            var deleted = materials.DiffOfOrigAndRevisedMaterialMS().Cast<Material>().Last();
+            var read = (Material)materials.OrigMSList[2];
+            Assert.Equal(new object[] { read.dataOption, read.tUnit, read.Plast }, new object[] { deleted.dataOption, deleted.tUnit, deleted.Plast });
 
             var elements = new DataElementList();
             elements.ReadOriginalMSCmd(ref original);
             elements.ReadRevisedMSCmd(ref revised);
             var members = new Hashtable { { 1, new NorbeviaMember(1, 4) } };
             ArrayList split;
-            var changed = elements.DiffOfOrigAndRevisedElementMS(ref members, out split).Cast<Element>().Select(e => e.iEL + " " + e.Flag).ToList();
-            Assert.Equal(new[] { "1 Edit", "4 Delete" }, split.Cast<Element>().Select(e => e.iEL + " " + e.Flag));
-            Assert.Equal(new[] { "5 New", "6 New", "3 Delete", "1 Edit" }, changed);
+            for (int pass = 0; pass < 2; pass++)
+            {
+                var changed = elements.DiffOfOrigAndRevisedElementMS(ref members, out split).Cast<Element>().Select(e => e.iEL + " " + e.Flag).ToList();
+                Assert.Equal(new[] { "1 Edit", "4 Delete" }, split.Cast<Element>().Select(e => e.iEL + " " + e.Flag));
+                Assert.Equal(new[] { "5 New", "6 New", "3 Delete", "1 Edit" }, changed);
+            }
         }
 
         [Fact]

@@ -93,6 +93,36 @@ Public Class BelveVoTests
     End Sub
 
     <Fact>
+    Public Sub AFileThatIsNoCurrentLinkIsNeitherTakenOverNorSaved()
+        Dim old = InDir("old.MRLnk")
+        Dim link As New LinkSettings()
+        link.Initialise()
+        link.LinkVerNo = 150100
+        WriteLink(old, link)
+        Dim lower = InDir("lower.mrlnk")
+        WriteLink(lower, link)
+        Dim broken = InDir("broken.MRLnk")
+        File.WriteAllText(broken, "not a link")
+        Using m = Manager(True)
+            Answering(m, "ConnectExisting_Click", old)
+            Assert.Contains("from an older version of the link manager", Status(m))
+            Assert.Equal("", ReadLink(old).CurRevitFile)
+            Answering(m, "ConnectExisting_Click", lower)
+            Assert.Equal(lower & " is not a valid link file or is missing", Status(m))
+            Assert.Equal("", ReadLink(lower).CurRevitFile)
+            Answering(m, "ConnectExisting_Click", broken)
+            Assert.Equal(broken & " is not a valid link file or is missing", Status(m))
+            Assert.Empty(reported)
+            Assert.True(Enabled(m, "NewLink"))
+            ' Saving with no link writes nothing.
+            Invoke(m, "SaveLink_Click")
+            Assert.Equal({""}, reported.ToArray())
+        End Using
+        ' The broken file was closed again.
+        File.WriteAllText(broken, "replaced")
+    End Sub
+
+    <Fact>
     Public Sub OpeningALinkShowsRevisionsOrRefusesIt()
         Dim file = InDir("rev.MRLnk")
         Dim link As New LinkSettings()
@@ -128,6 +158,7 @@ Public Class BelveVoTests
         Using m = Manager(True)
             m.LinkFileName = old
             Assert.Contains("from an older version of the link manager", Status(m))
+            Assert.Equal("", m.LinkFileName)
             Assert.True(Enabled(m, "NewLink"))
             Assert.False(Enabled(m, "RemoveLink"))
             For Each name In {InDir("missing.MRLnk"), InDir("rev.mrlnk")}
@@ -144,7 +175,7 @@ Public Class BelveVoTests
         Dim link As New LinkSettings()
         link.Initialise()
         link.CurRevitFile = InDir("tower.rvt")
-        link.SelectedIds = {7, 8}
+        link.SelectedIds = {7}
         WriteLink(file, link)
         Using m = Manager(True)
             m.LinkFileName = file
@@ -162,6 +193,15 @@ Public Class BelveVoTests
             Assert.Equal("No valid link file found", Status(m))
             Assert.Null(m.Link)
             Assert.True(Enabled(m, "NewLink"))
+        End Using
+        ' An empty selection means all elements.
+        link.SelectedIds = {}
+        link.SelectedElems = True
+        WriteLink(file, link)
+        Using m = Manager(True)
+            m.LinkFileName = file
+            Invoke(m, "SaveLink_Click")
+            Assert.False(ReadLink(file).SelectedElems)
         End Using
     End Sub
 
@@ -190,11 +230,13 @@ Public Class BelveVoTests
         exporter.addCmd(stories)
         exporter.writeFile(good)
         Dim bad = InDir("old.MSR")
-        File.WriteAllText(bad, "*VERSION" & vbCrLf & "15.01.00" & vbCrLf)
 
         Using m = Manager(True, newFile:=True)
-            Dim said = Answering(m, "Button2_Click_1", bad)
-            Assert.Contains("version is not compatible with version 15.02.01", Assert.Single(said))
+            For Each content In {"*VERSION" & vbCrLf & "15.01.00" & vbCrLf, "*VERSION" & vbCrLf & "draft" & vbCrLf, "*VERSION"}
+                File.WriteAllText(bad, content)
+                Dim said = Answering(m, "Button2_Click_1", bad)
+                Assert.Contains("version is not compatible with version 15.02.01", Assert.Single(said))
+            Next
             Assert.Equal(MSRvtLinkManager.Actions.Cancel, m.action)
             Assert.Empty(Answering(m, "Button2_Click_1", good))
             Assert.Equal(MSRvtLinkManager.Actions.ImportFiletoNewModel, m.action)

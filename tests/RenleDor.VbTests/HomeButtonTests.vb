@@ -37,7 +37,12 @@ Public Class HomeButtonTests
     <Fact>
     Public Sub PaintClipsToTheHouseAndSizesTheButton()
         Using ctl As New HomeButton.HomeButton()
+            ' A host's Paint handler runs too.
+            Dim painted = 0
+            AddHandler ctl.Paint, Sub() painted += 1
             Paint(ctl)
+            Paint(ctl)
+            Assert.Equal(2, painted)
             Dim button = ctl.Controls(0)
             Assert.Equal(New Rectangle(0, 0, 26, 26), button.Bounds)
             ' Inside the walls, beside the roof and outside the house.
