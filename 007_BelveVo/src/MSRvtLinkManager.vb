@@ -258,7 +258,8 @@ Public Class MSRvtLinkManager
     End Sub
 
     ''' <summary>
-    ''' The data always goes to mLinkFileName, not to a path taken from o. The file is overwritten.
+    ''' The data always goes to mLinkFileName, not to a path taken from o. The file is overwritten;
+    ''' with no link file nothing is written.
     ''' </summary>
     Sub SaveSoapData(ByVal o As LinkSettings)
 
