@@ -306,8 +306,6 @@ Public Class MSRvtLinkManager
         End If
         SaveSoapData(mLink)
         RaiseEvent SaveLinkInModelFile(mLinkFileName)
-        mLinkFileName = ""
-        mLink = Nothing
         LinkFileName = ""
         UpdateLinkStatLbl()
     End Sub

@@ -172,12 +172,8 @@ namespace CalsaVex
                 gbFeatureInfo.BringToFront();
                 gbFeatureInfo.Location = new System.Drawing.Point(treeViewLicence.Location.X + treeViewLicence.Width + 20, treeViewLicence.Location.Y);
 
-                CloudFeature feature = (CloudFeature)e.Node.Tag;
-
-                string featureName = feature.Name;
-                string featureVersion = feature.Version;
-
-                var cloudFeature = licencedFeatures.FirstOrDefault(x => x.Name == featureName && x.Version == featureVersion);
+                // The node keeps the feature that PopulateTree made it for.
+                var cloudFeature = (CloudFeature)e.Node.Tag;
 
                 lblSeats.Text = cloudFeature.TotalSeats;
                 lblSeatsInUse.Text = cloudFeature.SeatsInUse;
