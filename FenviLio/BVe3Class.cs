@@ -1,4 +1,3 @@
-using Errors = FenviLio.GlobalErrorBehaviorAttribute;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -9,7 +8,7 @@ using System.ServiceModel.Dispatcher;
 namespace FenviLio
 {
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession)]
-    [Errors(typeof(GlobalErrorHandler))]
+    [GlobalErrorBehavior(typeof(GlobalErrorHandler))]
     public class BVe3Class : IBVe3Class
     {
         private BraratixEngine Bve3Xfrm_BVe3X1;
@@ -95,15 +94,13 @@ namespace FenviLio
             const int n = 12;
             const int mm = 19;
 
-            float[] farr;
-            int k = n * mm;
-            farr = new float[k];
+            float[] farr = new float[n * mm];
             
             // load it with the values
             int m1 = 0;
-            for (int i = 0; i < 12; i++)
+            for (int i = 0; i < n; i++)
             {
-                for (int j = 0; j < 19; j++)
+                for (int j = 0; j < mm; j++)
                 {
                     // value at here
                     farr[m1] = Bve3Xfrm_BVe3X1.getFetch(i, j);
@@ -119,12 +116,11 @@ namespace FenviLio
             const int n = 12;
             const int mm = 19;
 
-            int k = n * mm;
             int m1 = 0;
-            int[] arr = new int[k];
-            for (int i = 0; i < 12; i++)
+            int[] arr = new int[n * mm];
+            for (int i = 0; i < n; i++)
             {
-                for (int j = 0; j < 19; j++)
+                for (int j = 0; j < mm; j++)
                 {
                     // value at here
                     arr[m1] = Bve3Xfrm_BVe3X1.getCat(i, j);
@@ -233,20 +229,20 @@ namespace FenviLio
         public bool GetBooleanValue(string DefText)
         {
             //Implementation of IBVe3Class.GetBooleanValue
-            bool flag1;
+            bool value;
             switch (DefText)
             {
                 case "Obstructions":
-                    flag1 = Bve3Xfrm_BVe3X1.Obstructions;
+                    value = Bve3Xfrm_BVe3X1.Obstructions;
                     break;
                 case "GoodSite":
-                    flag1 = Bve3Xfrm_BVe3X1.GoodSite;
+                    value = Bve3Xfrm_BVe3X1.GoodSite;
                     break;
                 default:
-                    flag1 = false;
+                    value = false;
                     break;
             }
-            return flag1;
+            return value;
         }
 
         public float GetSingleValue(string DefText)
@@ -377,7 +373,7 @@ namespace FenviLio
                     }
                     else
                     {
-                        f = (float)(Bve3Xfrm_BVe3X1.getCrestHt(K) / Bve3Xfrm_BVe3X1.getUpwLen(K)); 
+                        f = Bve3Xfrm_BVe3X1.getCrestHt(K) / Bve3Xfrm_BVe3X1.getUpwLen(K); 
                     }
                     break;
                 case "0.8*ObsHt":
@@ -1008,7 +1004,7 @@ namespace FenviLio
         public void setDesignCode(int dc)
         {
             //Implementation of IBVe3Class.setDesignCode
-            if (dc > (-1) & dc < 3)
+            if (dc > -1 && dc < 3)
             {
                 mDesignCode = dc;
             }
