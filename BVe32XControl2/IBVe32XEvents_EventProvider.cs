@@ -61,12 +61,12 @@ namespace BVe32XControl2
                 // connection point and their null checks consistent across threads.
                 Monitor.Enter(this, ref lockTaken);
                 // Null only before the first handler is added or after the last one was removed.
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 // Advise returns the cookie that remove_ later hands to Unadvise, so it must be
                 // kept on this same helper. If Advise throws, nothing is added to the list, and a
                 // connection point just obtained by Init stays held.
@@ -79,7 +79,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -98,12 +98,12 @@ namespace BVe32XControl2
                 Monitor.Enter(this, ref lockTaken);
                 // Null before the first add and after the last handler was removed, so there is
                 // nothing to search.
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     // count is read before RemoveAt, and the count <= 1 test below depends on that
                     // pre-removal value.
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
@@ -111,12 +111,11 @@ namespace BVe32XControl2
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
                             // Helpers created for other events leave this field null and are
                             // skipped.
-                            if ((helper.m_OnHchangedDelegate != null))
+                            if (helper.m_OnHchangedDelegate != null)
                             {
                                 // Delegate equality compares target and method, and for multicast
                                 // delegates the invocation list, rather than reference identity.
-                                // The mask keeps just the boolean result.
-                                if (((helper.m_OnHchangedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnHchangedDelegate.Equals(value))
                                 {
                                     // The entry leaves the list before Unadvise runs, so if
                                     // Unadvise throws it is no longer tracked here. The finally
@@ -127,7 +126,7 @@ namespace BVe32XControl2
                                     // list is now empty. Example: with one handler attached, count
                                     // is 1; after removal none remain, and the connection point is
                                     // released.
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         // Drops this runtime's reference to the connection point.
                                         // Nulling both fields makes the next add_ call run Init
@@ -142,14 +141,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -165,12 +164,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnAchangedDelegate = value;
@@ -178,7 +177,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -195,22 +194,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnAchangedDelegate != null))
+                            if (helper.m_OnAchangedDelegate != null)
                             {
-                                if (((helper.m_OnAchangedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnAchangedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -219,14 +218,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -242,12 +241,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnIDChangedDelegate = value;
@@ -255,7 +254,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -272,22 +271,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnIDChangedDelegate != null))
+                            if (helper.m_OnIDChangedDelegate != null)
                             {
-                                if (((helper.m_OnIDChangedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnIDChangedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -296,14 +295,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -319,12 +318,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnBrowsedDelegate = value;
@@ -332,7 +331,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -349,22 +348,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnBrowsedDelegate != null))
+                            if (helper.m_OnBrowsedDelegate != null)
                             {
-                                if (((helper.m_OnBrowsedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnBrowsedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -373,14 +372,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -396,12 +395,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnSelectedDelegate = value;
@@ -409,7 +408,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -426,22 +425,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnSelectedDelegate != null))
+                            if (helper.m_OnSelectedDelegate != null)
                             {
-                                if (((helper.m_OnSelectedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnSelectedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -450,14 +449,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -473,12 +472,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnSiteLoadedDelegate = value;
@@ -486,7 +485,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -503,22 +502,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnSiteLoadedDelegate != null))
+                            if (helper.m_OnSiteLoadedDelegate != null)
                             {
-                                if (((helper.m_OnSiteLoadedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnSiteLoadedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -527,14 +526,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -550,12 +549,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnSiteSavedDelegate = value;
@@ -563,7 +562,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -580,22 +579,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnSiteSavedDelegate != null))
+                            if (helper.m_OnSiteSavedDelegate != null)
                             {
-                                if (((helper.m_OnSiteSavedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnSiteSavedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -604,14 +603,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -627,12 +626,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnEditedDelegate = value;
@@ -640,7 +639,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -657,22 +656,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnEditedDelegate != null))
+                            if (helper.m_OnEditedDelegate != null)
                             {
-                                if (((helper.m_OnEditedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnEditedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -681,14 +680,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -704,12 +703,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnCalculatedDelegate = value;
@@ -717,7 +716,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -734,22 +733,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnCalculatedDelegate != null))
+                            if (helper.m_OnCalculatedDelegate != null)
                             {
-                                if (((helper.m_OnCalculatedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnCalculatedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -758,14 +757,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -781,12 +780,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnOptionsSetDelegate = value;
@@ -794,7 +793,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -811,22 +810,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnOptionsSetDelegate != null))
+                            if (helper.m_OnOptionsSetDelegate != null)
                             {
-                                if (((helper.m_OnOptionsSetDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnOptionsSetDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -835,14 +834,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -858,12 +857,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnSiteBuiltDelegate = value;
@@ -871,7 +870,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -888,22 +887,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnSiteBuiltDelegate != null))
+                            if (helper.m_OnSiteBuiltDelegate != null)
                             {
-                                if (((helper.m_OnSiteBuiltDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnSiteBuiltDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -912,14 +911,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -935,12 +934,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnWizardRunDelegate = value;
@@ -948,7 +947,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -965,22 +964,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnWizardRunDelegate != null))
+                            if (helper.m_OnWizardRunDelegate != null)
                             {
-                                if (((helper.m_OnWizardRunDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnWizardRunDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -989,14 +988,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1012,12 +1011,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnIDUnknownDelegate = value;
@@ -1025,7 +1024,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1042,22 +1041,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnIDUnknownDelegate != null))
+                            if (helper.m_OnIDUnknownDelegate != null)
                             {
-                                if (((helper.m_OnIDUnknownDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnIDUnknownDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -1066,14 +1065,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1089,12 +1088,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnAccessDeniedDelegate = value;
@@ -1102,7 +1101,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1119,22 +1118,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnAccessDeniedDelegate != null))
+                            if (helper.m_OnAccessDeniedDelegate != null)
                             {
-                                if (((helper.m_OnAccessDeniedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnAccessDeniedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -1143,14 +1142,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1166,12 +1165,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnAuthorizedDelegate = value;
@@ -1179,7 +1178,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1196,22 +1195,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnAuthorizedDelegate != null))
+                            if (helper.m_OnAuthorizedDelegate != null)
                             {
-                                if (((helper.m_OnAuthorizedDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnAuthorizedDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -1220,14 +1219,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1243,12 +1242,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnClickDelegate = value;
@@ -1256,7 +1255,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1273,22 +1272,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnClickDelegate != null))
+                            if (helper.m_OnClickDelegate != null)
                             {
-                                if (((helper.m_OnClickDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnClickDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -1297,14 +1296,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1320,12 +1319,12 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_ConnectionPoint == null))
+                if (m_ConnectionPoint == null)
                 {
                     Init();
                 }
                 IBVe32XEvents_SinkHelper info = new IBVe32XEvents_SinkHelper();
-                int cookie = default(int);
+                int cookie;
                 m_ConnectionPoint.Advise(info, out cookie);
                 info.m_dwCookie = cookie;
                 info.m_OnKeyPressDelegate = value;
@@ -1333,7 +1332,7 @@ namespace BVe32XControl2
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
@@ -1350,22 +1349,22 @@ namespace BVe32XControl2
             try
             {
                 Monitor.Enter(this, ref lockTaken);
-                if ((m_aEventSinkHelpers != null))
+                if (m_aEventSinkHelpers != null)
                 {
                     int count = m_aEventSinkHelpers.Count;
-                    int index = default(int);
+                    int index = 0;
                     if (0 < count)
                     {
                         do
                         {
                             IBVe32XEvents_SinkHelper helper = (IBVe32XEvents_SinkHelper)m_aEventSinkHelpers[index];
-                            if ((helper.m_OnKeyPressDelegate != null))
+                            if (helper.m_OnKeyPressDelegate != null)
                             {
-                                if (((helper.m_OnKeyPressDelegate.Equals(value) ? 1 : 0) & 255) != 0)
+                                if (helper.m_OnKeyPressDelegate.Equals(value))
                                 {
                                     m_aEventSinkHelpers.RemoveAt(index);
                                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                    if ((count <= 1))
+                                    if (count <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -1374,14 +1373,14 @@ namespace BVe32XControl2
                                     break;
                                 }
                             }
-                            index = (index + 1);
-                        } while ((index < count));
+                            index++;
+                        } while (index < count);
                     }
                 }
             }
             finally
             {
-                if ((lockTaken == true))
+                if (lockTaken)
                 {
                     Monitor.Exit(this);
                 }
