@@ -53,7 +53,7 @@ Public Class BelveVoTests
     Public Sub NewLinkIsWrittenForThisModelAndReported()
         Using m = Manager(True)
             Dim file = InDir("new.MRLnk")
-            Answering(m, "Button1_Click", file)
+            Answering(m, "NewLink_Click", file)
             Dim link = ReadLink(file)
             Assert.Equal(LinkSettings.CurrentLinkVerNo, link.LinkVerNo)
             Assert.Equal(InDir("tower.rvt"), link.CurRevitFile)
@@ -187,7 +187,7 @@ Public Class BelveVoTests
             Invoke(m, "SaveLink_Click")
             Assert.False(ReadLink(file).SelectedElems)
 
-            Invoke(m, "Button2_Click")
+            Invoke(m, "RemoveLink_Click")
             Assert.Equal("", ReadLink(file).CurRevitFile)
             Assert.Equal({file, file, file}, reported.ToArray())
             Assert.Equal("No valid link file found", Status(m))
@@ -234,11 +234,11 @@ Public Class BelveVoTests
         Using m = Manager(True, newFile:=True)
             For Each content In {"*VERSION" & vbCrLf & "15.01.00" & vbCrLf, "*VERSION" & vbCrLf & "draft" & vbCrLf, "*VERSION"}
                 File.WriteAllText(bad, content)
-                Dim said = Answering(m, "Button2_Click_1", bad)
+                Dim said = Answering(m, "ImportExchFileToNewModel_Click", bad)
                 Assert.Contains("version is not compatible with version 15.02.01", Assert.Single(said))
             Next
             Assert.Equal(MSRvtLinkManager.Actions.Cancel, m.action)
-            Assert.Empty(Answering(m, "Button2_Click_1", good))
+            Assert.Empty(Answering(m, "ImportExchFileToNewModel_Click", good))
             Assert.Equal(MSRvtLinkManager.Actions.ImportFiletoNewModel, m.action)
             Assert.Equal(good, m.StandaloneExchFile)
         End Using

@@ -22,7 +22,7 @@ Public Class MSRvtLinkManager
         ImportFiletoNewModel
         ChooseIDs
     End Enum
-    Public Delegate Sub SaveLinkDg(ByVal fileanme As String)
+    Public Delegate Sub SaveLinkDg(ByVal fileName As String)
     Public StandaloneExchFile As String
     Public NewFile As Boolean
     Dim LastpathSelected As String = ""
@@ -30,7 +30,7 @@ Public Class MSRvtLinkManager
     ''' <summary>
     ''' This must stay equal to sLinkVerNo with the dots removed: "15.02.01" gives 150201.
     ''' </summary>
-    Private LinkVerNo As Integer = 150201
+    Private LinkVerNo As Integer = LinkSettings.CurrentLinkVerNo
     Private sLinkVerNo As String = "15.02.01"
 
     Public ReadOnly Property Link As LinkSettings
@@ -44,7 +44,7 @@ Public Class MSRvtLinkManager
     ''' file is written at once and the host is told the path through SaveLinkInModelFile, so the
     ''' model can store it.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewLink.Click
+    Private Sub NewLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewLink.Click
         '.mrlnk
         SaveFileDialog1.Filter = "MRLnk files(*.MRLnk)|*.MRLnk|All files(*.*)|*.*"
         SaveFileDialog1.DefaultExt = "MRLnk"
@@ -270,10 +270,7 @@ Public Class MSRvtLinkManager
             RadioButton1.Checked = True
         End If
 
-        Dim file As System.IO.StreamWriter
-        file = Nothing
-
-        file = New System.IO.StreamWriter(mLinkFileName)
+        Dim file As New System.IO.StreamWriter(mLinkFileName)
         Dim writer As XmlSerializer = New XmlSerializer(o.GetType())
         writer.Serialize(file, o)
         file.Close()
@@ -288,15 +285,13 @@ Public Class MSRvtLinkManager
         Dim o As LinkSettings
         Using file As System.IO.FileStream = New System.IO.FileStream(lnkfile, FileMode.Open, System.IO.FileAccess.Read)
 
-            Dim newLnk As New LinkSettings
-
-            Dim reader As New System.Xml.Serialization.XmlSerializer(newLnk.GetType())
+            Dim reader As New System.Xml.Serialization.XmlSerializer(GetType(LinkSettings))
             o = reader.Deserialize(file)
         End Using
         Return o
     End Function
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveLink.Click
+    Private Sub RemoveLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveLink.Click
         If FromRevit Then
             ' Only this side's connection is cleared and saved. The path is dropped after that, so
             ' the save still reaches the file.
@@ -367,13 +362,13 @@ Public Class MSRvtLinkManager
         If mLink IsNot Nothing Then SaveSoapData(mLink)
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As System.EventArgs) Handles ExptStandAlone.Click
+    Private Sub ExptStandAlone_Click(sender As Object, e As System.EventArgs) Handles ExptStandAlone.Click
         DialogResult = Windows.Forms.DialogResult.OK
         action = Actions.ExportStandAloneFile
         Me.Close()
     End Sub
 
-    Private Sub Button2_Click_1(sender As Object, e As System.EventArgs) Handles ImportExchFileToNewModel.Click
+    Private Sub ImportExchFileToNewModel_Click(sender As Object, e As System.EventArgs) Handles ImportExchFileToNewModel.Click
         If FromRevit Then
             OpenFileDialog1.Filter = "MSR files(*.MSR)|*.MSR|All files(*.*)|*.*"
             OpenFileDialog1.DefaultExt = "MSR"
