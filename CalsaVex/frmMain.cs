@@ -38,8 +38,7 @@ namespace CalsaVex
             // string when it is absent.
             using (RegistryKey reg = Registry.CurrentUser.CreateSubKey(@"Software\RenleDor\Licence"))
             {
-                string d = string.Empty;
-                return reg.GetValue("RMSContactServer", d).ToString();
+                return reg.GetValue("RMSContactServer", string.Empty).ToString();
             }
         }
 
@@ -124,7 +123,7 @@ namespace CalsaVex
 
             // With no matching entitlement, the second pass is skipped and the tree shows only the
             // root node.
-            if (entitlementIds.Count() == 0)
+            if (entitlementIds.Count == 0)
             {
                 return features;
             }
