@@ -25,76 +25,76 @@ namespace OLEDB2SQLCE
 
             if (args.Length > 1)
             {
-                string SQLfile, SQLfile2;
+                string MDBfile, SQLfile;
 
-                SQLfile = args[0];
+                MDBfile = args[0];
 
-                SQLfile2 = args[1];
+                SQLfile = args[1];
 
-                if ((System.IO.File.Exists(SQLfile)) && (System.IO.File.Exists(SQLfile2)))
+                if ((System.IO.File.Exists(MDBfile)) && (System.IO.File.Exists(SQLfile)))
                 {
                     strLog.Add("Go files ok");
 
                     OleDbConnection MDBConnection = new OleDbConnection(@"Provider="
-                    + "Microsoft.Jet.OLEDB.4.0;Data Source=" + SQLfile);
+                    + "Microsoft.Jet.OLEDB.4.0;Data Source=" + MDBfile);
                     MDBConnection.Open();
                     strLog.Add("Made mdb connection");
 
                     SqlCeConnection SQLConnection = new SqlCeConnection(
-                    "Data Source=" + SQLfile2);
+                    "Data Source=" + SQLfile);
                     SQLConnection.Open();
                     strLog.Add("Made sql connection");                   
-                    string[] ary;
+                    string[] tables;
                     // An entry "a|b" names the Compact table before the bar and the Access table
                     // after it. Plain entries use the same name on both sides.
-                    string[] ary1 = { "[AllChannel]", "[AllCHS]", "[AllEqAngle]", "[AllGrades]", "[AllISection]", "[AllSections]", "[AllSHSRHS]", "[AllUnEqAngle]" };
-                    string[] ary2 = { "[UserSectbl]|[UserSections]" };
-                    string[] ary3 = { "[CalcTable]", "[Quotes]" };
-                    string[] ary4 = { "[RWalls]" };
+                    string[] sectionTables = { "[AllChannel]", "[AllCHS]", "[AllEqAngle]", "[AllGrades]", "[AllISection]", "[AllSections]", "[AllSHSRHS]", "[AllUnEqAngle]" };
+                    string[] userSectionTables = { "[UserSectbl]|[UserSections]" };
+                    string[] powerPadTables = { "[CalcTable]", "[Quotes]" };
+                    string[] retainingWallTables = { "[RWalls]" };
                     // The target file name without its extension picks the table set. "usersec"
                     // and "powerpad" must match exactly, ignoring case; any name ending in
-                    // "rwalls" picks ary4; anything else falls back to ary1.
-                    string curTable = System.IO.Path.GetFileNameWithoutExtension(SQLfile2) ;
-                    if( curTable.ToLower() =="usersec")
-                        ary = ary2;
-                    else if (curTable.ToLower() == "powerpad")
-                        ary = ary3;
-                    else if (curTable.ToLower().EndsWith("rwalls"))
-                        ary = ary4;
+                    // "rwalls" picks retainingWallTables; anything else falls back to sectionTables.
+                    string targetName = System.IO.Path.GetFileNameWithoutExtension(SQLfile) ;
+                    if( targetName.ToLower() =="usersec")
+                        tables = userSectionTables;
+                    else if (targetName.ToLower() == "powerpad")
+                        tables = powerPadTables;
+                    else if (targetName.ToLower().EndsWith("rwalls"))
+                        tables = retainingWallTables;
                     else
-                        ary = ary1;
+                        tables = sectionTables;
 
-                    foreach (string strTable in ary)
+                    foreach (string strTable in tables)
                     {
                         // Each table fails on its own: an exception is logged and counted, and the
                         // loop moves on to the next table. Its command is released either way.
                         SqlCeCommand command = null;
                         try
                         {
-                            string oleDBTable = strTable;
                             string sqlTable = strTable;
+                            string oleDBTable = strTable;
                             if (strTable.Contains("|"))
                             {
                                 int i=strTable.IndexOf("|");
-                                oleDBTable= strTable.Substring(0, i);
-                                sqlTable = strTable.Substring(i+1);
+                                sqlTable= strTable.Substring(0, i);
+                                oleDBTable = strTable.Substring(i+1);
                             }
 
 
                             command = SQLConnection.CreateCommand();
-                            strLog.Add("Table " + oleDBTable);
+                            strLog.Add("Table " + sqlTable);
                             // The target is emptied before any row is read from Access. If a later
                             // step throws, the table stays empty or partly filled.
-                            command.CommandText = "DELETE FROM " + oleDBTable;
+                            command.CommandText = "DELETE FROM " + sqlTable;
                             command.ExecuteNonQuery();
                             strLog.Add("cleared table");
-                            SqlCeDataAdapter sda = new SqlCeDataAdapter("Select * from " + oleDBTable, SQLConnection);
-                            OleDbDataAdapter da2 = new OleDbDataAdapter("Select * from " + sqlTable, MDBConnection);
+                            SqlCeDataAdapter sqlAdapter = new SqlCeDataAdapter("Select * from " + sqlTable, SQLConnection);
+                            OleDbDataAdapter mdbAdapter = new OleDbDataAdapter("Select * from " + oleDBTable, MDBConnection);
                             DataSet SQLDS = new DataSet();
-                            DataSet ODDS2 = new DataSet();
+                            DataSet MDBDS = new DataSet();
 
-                            da2.Fill(ODDS2);
-                            DataTable mdbDT = ODDS2.Tables[0];
+                            mdbAdapter.Fill(MDBDS);
+                            DataTable mdbDT = MDBDS.Tables[0];
 
                             ArrayList mdbColumns = new ArrayList();
                             foreach (DataColumn column in mdbDT.Columns)
@@ -103,7 +103,7 @@ namespace OLEDB2SQLCE
                                 // IndexOf can pair them. In UserSectbl, two Access names are also
                                 // mapped onto different target names.
                                 string strColumn = column.ColumnName.Replace("-", "_");
-                                if (oleDBTable == "[UserSectbl]")
+                                if (sqlTable == "[UserSectbl]")
                                 {
                                     if(strColumn =="ShearAreaY")
                                         strColumn = "ShearAy";
@@ -116,7 +116,7 @@ namespace OLEDB2SQLCE
                             // column. Access columns without a match are never written.
                             Boolean[] bDone = new Boolean[mdbColumns.Count];
 
-                            sda.Fill(SQLDS);
+                            sqlAdapter.Fill(SQLDS);
 
                             DataTable sqlDT = SQLDS.Tables[0];
 
@@ -138,7 +138,7 @@ namespace OLEDB2SQLCE
                                     int index = mdbColumns.IndexOf(strColumn);
                                     if (index > -1)
                                     {
-                                        bDone[index ] = true;
+                                        bDone[index] = true;
                                         strInsertValues += "@" + strColumn + ",";
                                         string strColName = column.ColumnName;
                                         // Names containing a dash, and the name Order, are
@@ -151,7 +151,7 @@ namespace OLEDB2SQLCE
 
                                         strInsertFields += strColName + ",";
 
-                                        if (curTable.ToLower() == "powerpad")
+                                        if (targetName.ToLower() == "powerpad")
                                         {
                                             if (column.ColumnName == "Calc"||column.ColumnName =="Quote")
                                             {
@@ -170,7 +170,7 @@ namespace OLEDB2SQLCE
                                         if (SQLdType == SqlDbType.NVarChar)
                                         {
                                             int textLength = 50;
-                                            if (curTable.ToLower() == "powerpad")
+                                            if (targetName.ToLower() == "powerpad")
                                             {
                                                 if (column.ColumnName == "Title"||(column.ColumnName=="Sketch"))
                                                 {
@@ -195,7 +195,7 @@ namespace OLEDB2SQLCE
                             strInsertFields = strInsertFields.Substring(0, strInsertFields.Length - 1);
                             strInsertValues = strInsertValues.Substring(0, strInsertValues.Length - 1);
 
-                            String strSQL = "INSERT INTO " + oleDBTable + " (" + strInsertFields + ") VALUES (" + strInsertValues + ")";
+                            String strSQL = "INSERT INTO " + sqlTable + " (" + strInsertFields + ") VALUES (" + strInsertValues + ")";
 
                             command.CommandText = strSQL;
 
@@ -211,7 +211,7 @@ namespace OLEDB2SQLCE
                                 {
                                     string strColName = "@" + (string)mdbColumns[j];
 
-                                    if (bDone[j]==true)
+                                    if (bDone[j])
                                     {
                                         command.Parameters[strColName].Value = dr.ItemArray[j];
                                     }
@@ -224,10 +224,10 @@ namespace OLEDB2SQLCE
 
                             }
 
-                            ODDS2.Dispose();
-                            da2.Dispose();
+                            MDBDS.Dispose();
+                            mdbAdapter.Dispose();
                             SQLDS.Dispose();
-                            sda.Dispose();
+                            sqlAdapter.Dispose();
                         }
                         catch (Exception ex)
                         {
