@@ -46,7 +46,7 @@ namespace LordaTia
             //merging cells
             table.Cell(1, 2).Merge(table.Cell(numberOfRows, 2));
 
-            if (printPicture == true)
+            if (printPicture)
             {
                 // The picture goes into the merged cell, which after the merge is addressed as
                 // cell (1, 2).
@@ -356,7 +356,7 @@ namespace LordaTia
                 // Two columns totalling 491.81 points, close to the 491.8 used in
                 // createMasterKeyTable. The autofit set here is overridden by the fixed widths
                 // below.
-                if (windLoading == true)
+                if (windLoading)
                 {
                     //converting the above string to an Microsoft Word table
                     table = myRange.ConvertToTable("\t", Type.Missing, 2, Missing.Value, Missing.Value,

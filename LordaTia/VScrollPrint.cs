@@ -41,7 +41,7 @@ namespace LordaTia
         {
             // The bar is sized to the line count and set to the current index, which table and "X"
             // lines can move forward.
-            Progress p = new Progress(contents.Count());
+            Progress p = new Progress(contents.Length);
             try
             {
                 p.Show();

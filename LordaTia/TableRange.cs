@@ -159,7 +159,7 @@ namespace LordaTia
             this.myTable.Cell(2, 2).Merge(this.myTable.Cell(2, 4));
         }
 
-        public void typeTutuHeader(bool perNode)
+        public void typeTwentyTwoHeader(bool perNode)
         {
             if (!perNode)
             {
@@ -181,7 +181,7 @@ namespace LordaTia
             }
         }
 
-        public void typeTwoFiveHeader()
+        public void typeTwentyFiveHeader()
         {
             // A count of 1 adds two rows. The later merges address row 3, so row 3 must be a row
             // that existed before this call.
@@ -237,9 +237,9 @@ namespace LordaTia
             // "Level No." is shown only when grid references are on and frameType equals 3.
             // Otherwise the first column reads "Member No.". perNode overrides both with "Load
             // Case No.".
-            string text2 = (gridReferences && (frameType == 3)) ? "Level No." : "Member No.";
+            string memberHeading = (gridReferences && (frameType == 3)) ? "Level No." : "Member No.";
             this.myTable.Cell(1, 1).Range.Text = tableTitle;
-            this.myTable.Cell(2, 1).Range.Text = perNode ? "Load Case No." : text2;
+            this.myTable.Cell(2, 1).Range.Text = perNode ? "Load Case No." : memberHeading;
             this.myTable.Cell(2, 2).Range.Text = "Node End1 End2";
             this.myTable.Cell(2, 3).Range.Text = frameType0 ? "Torque Moment (kNm)" : "Axial Force (kN)";
             this.myTable.Cell(2, 4).Range.Text = "Shear Force (kN)";
@@ -254,13 +254,13 @@ namespace LordaTia
             // For one node per table the two group captions become "Node" followed by the given
             // text, with no space between them. Otherwise both read the same support reactions
             // caption.
-            string text2 = perNode ? ("Node" + nodeReaction1) : "Support Reactions (kN and kNm)";
-            string text3 = perNode ? ("Node" + nodeReaction2) : "Support Reactions (kN and kNm)";
+            string reactionsCaption1 = perNode ? ("Node" + nodeReaction1) : "Support Reactions (kN and kNm)";
+            string reactionsCaption2 = perNode ? ("Node" + nodeReaction2) : "Support Reactions (kN and kNm)";
             this.myTable.Cell(1, 1).Range.Text = tableTitle;
             this.myTable.Cell(2, 1).Range.Text = perNode ? "Node" : "Load Case";
-            this.myTable.Cell(2, 2).Range.Text = text2;
+            this.myTable.Cell(2, 2).Range.Text = reactionsCaption1;
             this.myTable.Cell(2, 3).Range.Text = perNode ? "Node" : "Load Case";
-            this.myTable.Cell(2, 4).Range.Text = text3;
+            this.myTable.Cell(2, 4).Range.Text = reactionsCaption2;
             this.myTable.Cell(3, 2).Range.Text = "Rx → (kN)";
             this.myTable.Cell(3, 3).Range.Text = "Ry ↑ (kN)";
             this.myTable.Cell(3, 4).Range.Text = "Mz ↗ (kNm)";
@@ -289,9 +289,9 @@ namespace LordaTia
 
         public void typeFiveHeadings(string tableTitle, bool listPerCase, bool gridReferences)
         {
-            string text2 = gridReferences ? "Level No." : "Member No.";
+            string memberHeading = gridReferences ? "Level No." : "Member No.";
             this.myTable.Cell(1, 1).Range.Text = tableTitle;
-            this.myTable.Cell(2, 1).Range.Text = listPerCase ? "Load Case" : text2;
+            this.myTable.Cell(2, 1).Range.Text = listPerCase ? "Load Case" : memberHeading;
             this.myTable.Cell(2, 2).Range.Text = "Node End1 End2";
             this.myTable.Cell(2, 3).Range.Text = "Axial Force (kN)";
             this.myTable.Cell(2, 4).Range.Text = "Torque Moment (kNm)";
@@ -433,7 +433,7 @@ namespace LordaTia
             this.myTable.Cell(3, 8).Range.Text = "Rz ↗ (kN)";
         }
 
-        public void typeTutuHeadings(string tableTitle, bool perNode)
+        public void typeTwentyTwoHeadings(string tableTitle, bool perNode)
         {
             if (!perNode)
             {
@@ -465,7 +465,7 @@ namespace LordaTia
             }
         }
 
-        public void typeTwoFiveHeadings(string tableTitle)
+        public void typeTwentyFiveHeadings(string tableTitle)
         {
             this.myTable.Cell(1, 1).Range.Text = tableTitle;
             this.myTable.Cell(2, 1).Range.Text = "Member No.";
@@ -594,11 +594,11 @@ namespace LordaTia
                 // becomes 107.5. The table needs at least eight columns.
                 for (int i = 2; i <= 7; i++)
                 {
-                    float num2 = this.myTable.Columns[1].Width - 12.5f;
-                    this.myTable.Columns[i].SetWidth(num2, Microsoft.Office.Interop.Word.WdRulerStyle.wdAdjustNone);
+                    float width = this.myTable.Columns[1].Width - 12.5f;
+                    this.myTable.Columns[i].SetWidth(width, Microsoft.Office.Interop.Word.WdRulerStyle.wdAdjustNone);
                 }
-                float num = this.myTable.Columns[1].Width + 57.5f;
-                this.myTable.Columns[8].SetWidth(num, Microsoft.Office.Interop.Word.WdRulerStyle.wdAdjustNone);
+                float lastWidth = this.myTable.Columns[1].Width + 57.5f;
+                this.myTable.Columns[8].SetWidth(lastWidth, Microsoft.Office.Interop.Word.WdRulerStyle.wdAdjustNone);
             }
         }
 

@@ -51,7 +51,7 @@ namespace LordaTia
                             break;
                     }
                 }
-                else if ((line.Length == 1) && (line == "Z"))
+                else if (line == "Z")
                 {
                     // Returning the index before Z lets the caller, after its own increment, land
                     // on the Z line itself.
@@ -252,16 +252,16 @@ namespace LordaTia
                 tableRange.convertToTable(getTableRows(7));
 
             }
-            tableRange.typeTutuHeader(perNode);
-            tableRange.typeTutuHeadings(tableTitle, perNode);
+            tableRange.typeTwentyTwoHeader(perNode);
+            tableRange.typeTwentyTwoHeadings(tableTitle, perNode);
             tableRange.exitTable();
         }
         private void type25()
         {
             TableRange tableRange = new TableRange();
             tableRange.convertToTable(getTableRows(11));
-            tableRange.typeTwoFiveHeader();
-            tableRange.typeTwoFiveHeadings(tableTitle);
+            tableRange.typeTwentyFiveHeader();
+            tableRange.typeTwentyFiveHeadings(tableTitle);
             tableRange.exitTable();
         }
 

@@ -40,7 +40,7 @@ namespace LordaTia
         {
             createSelection();
 
-            if (selection != null && safeExport == true)
+            if (selection != null && safeExport)
             {
                 Word.Range rang = Globals.ThisDocument.Application.ActiveDocument.Content;
                 // Setting Start to the end of the content collapses the selection there.
