@@ -266,7 +266,7 @@ namespace Revit.MS
 				return 0;
 		}
 
-		public int CompareTo1(Object obj)
+		public int CompareToGeometry(Object obj)
 		{
 			Element e = (Element)obj;
 	

@@ -53,7 +53,7 @@ namespace Revit.MS
                 if (copiedHash.Contains(currentElement.iEL))
                 {
                     // If Editted - Return the Element
-                    if (currentElement.CompareTo1(copiedHash[currentElement.iEL]) != 0)
+                    if (currentElement.CompareToGeometry(copiedHash[currentElement.iEL]) != 0)
                     {
                         currentElement.Flag = MemberStatus.Edit;
                         iList.Add(currentElement);
@@ -179,58 +179,58 @@ namespace Revit.MS
             
             Element currentElement = new Element();
 
-            currentElement.iEL = Int32.Parse(iAttrArr[0].ToString().Trim());
+            currentElement.iEL = Int32.Parse(iAttrArr[0].Trim());
 
             // BEAM or BRACE
-            if (iAttrArr[1].ToString().Trim() == "BEAM" || iAttrArr[1].ToString().Trim() == "BRACE")
+            if (iAttrArr[1].Trim() == "BEAM" || iAttrArr[1].Trim() == "BRACE")
             {
                 // Member Type
-                if (iAttrArr[1].ToString().Trim() == "BRACE")
+                if (iAttrArr[1].Trim() == "BRACE")
                     currentElement.type = ElementType.BRACE;
                 else
                     currentElement.type = ElementType.BEAM;
                 
                 // Rotation Angle
                 currentElement.InitCord(6);
-                currentElement.Cord[0] = Double.Parse(iAttrArr[7].ToString().Trim());
-                currentElement.Cord[1] = Double.Parse(iAttrArr[8].ToString().Trim());
-                currentElement.Cord[2] = Double.Parse(iAttrArr[9].ToString().Trim());
-                currentElement.Cord[3] = Double.Parse(iAttrArr[10].ToString().Trim());
-                currentElement.Cord[4] = Double.Parse(iAttrArr[11].ToString().Trim());
-                currentElement.Cord[5] = Double.Parse(iAttrArr[12].ToString().Trim());
+                currentElement.Cord[0] = Double.Parse(iAttrArr[7].Trim());
+                currentElement.Cord[1] = Double.Parse(iAttrArr[8].Trim());
+                currentElement.Cord[2] = Double.Parse(iAttrArr[9].Trim());
+                currentElement.Cord[3] = Double.Parse(iAttrArr[10].Trim());
+                currentElement.Cord[4] = Double.Parse(iAttrArr[11].Trim());
+                currentElement.Cord[5] = Double.Parse(iAttrArr[12].Trim());
             } 
             
             // TRUSS
-            else if(iAttrArr[1].ToString().Trim() == "TRUSS")
+            else if(iAttrArr[1].Trim() == "TRUSS")
             {                
                 currentElement.type = ElementType.TRUSS;
                 
                 // Rotation Angle
                 currentElement.InitCord(6);
-                currentElement.Cord[0] = Double.Parse(iAttrArr[7].ToString().Trim());
-                currentElement.Cord[1] = Double.Parse(iAttrArr[8].ToString().Trim());
-                currentElement.Cord[2] = Double.Parse(iAttrArr[9].ToString().Trim());
-                currentElement.Cord[3] = Double.Parse(iAttrArr[10].ToString().Trim());
-                currentElement.Cord[4] = Double.Parse(iAttrArr[11].ToString().Trim());
-                currentElement.Cord[5] = Double.Parse(iAttrArr[12].ToString().Trim());
+                currentElement.Cord[0] = Double.Parse(iAttrArr[7].Trim());
+                currentElement.Cord[1] = Double.Parse(iAttrArr[8].Trim());
+                currentElement.Cord[2] = Double.Parse(iAttrArr[9].Trim());
+                currentElement.Cord[3] = Double.Parse(iAttrArr[10].Trim());
+                currentElement.Cord[4] = Double.Parse(iAttrArr[11].Trim());
+                currentElement.Cord[5] = Double.Parse(iAttrArr[12].Trim());
             }
             
             // PLATE
-            else if (iAttrArr[1].ToString().Trim() == "FLOOR" || iAttrArr[1].ToString().Trim() == "WALL")
+            else if (iAttrArr[1].Trim() == "FLOOR" || iAttrArr[1].Trim() == "WALL")
             {
                 // Member Type
-                if (iAttrArr[1].ToString().Trim() == "FLOOR")
+                if (iAttrArr[1].Trim() == "FLOOR")
                     currentElement.type = ElementType.FLOOR;
                 else
                     currentElement.type = ElementType.WALL;
 
                 // Sub-division
-                currentElement.iSUB = Int32.Parse(iAttrArr[5].ToString().Trim());
+                currentElement.iSUB = Int32.Parse(iAttrArr[5].Trim());
 
                 // Sub-division width
-                currentElement.iWID = Int32.Parse(iAttrArr[6].ToString().Trim());
+                currentElement.iWID = Int32.Parse(iAttrArr[6].Trim());
 
-                currentElement.iN1 = Int32.Parse(iAttrArr[4].ToString().Trim());
+                currentElement.iN1 = Int32.Parse(iAttrArr[4].Trim());
                 // For FLOOR and WALL, field 4 is the vertex count N, and the next N non-empty
                 // lines each hold x, y, z. This reads 3N values.
                 currentElement.InitCord(currentElement.iN1 * 3);
@@ -244,29 +244,29 @@ namespace Revit.MS
                     if (strArr[i] == "")        continue;
 
                     string[] strCoef = strArr[i].Split(sSplit.ToCharArray());
-                    currentElement.Cord[j * 3] = Double.Parse(strCoef[0].ToString().Trim());
-                    currentElement.Cord[j * 3 + 1] = Double.Parse(strCoef[1].ToString().Trim());
-                    currentElement.Cord[j * 3 + 2] = Double.Parse(strCoef[2].ToString().Trim());
+                    currentElement.Cord[j * 3] = Double.Parse(strCoef[0].Trim());
+                    currentElement.Cord[j * 3 + 1] = Double.Parse(strCoef[1].Trim());
+                    currentElement.Cord[j * 3 + 2] = Double.Parse(strCoef[2].Trim());
                     j++;
                 }
             }
 
             // Section Property
-            currentElement.iMAT = Int32.Parse(iAttrArr[2].ToString().Trim());
-            currentElement.iPRO = Int32.Parse(iAttrArr[3].ToString().Trim());
+            currentElement.iMAT = Int32.Parse(iAttrArr[2].Trim());
+            currentElement.iPRO = Int32.Parse(iAttrArr[3].Trim());
 
             // Line members take their nodes here; FLOOR and WALL keep the vertex count set above,
             // as the revised reader does.
             if (currentElement.type <= ElementType.TRUSS)
             {
-                currentElement.iN1 = Int32.Parse(iAttrArr[5].ToString().Trim());
-                currentElement.iN2 = Int32.Parse(iAttrArr[4].ToString().Trim());
+                currentElement.iN1 = Int32.Parse(iAttrArr[5].Trim());
+                currentElement.iN2 = Int32.Parse(iAttrArr[4].Trim());
             }
 
             // Only for types ordered at or before TRUSS is the angle read from field 6.
             if (currentElement.type <= ElementType.TRUSS)
             {
-                    currentElement.angle = Double.Parse(iAttrArr[6].ToString().Trim());
+                    currentElement.angle = Double.Parse(iAttrArr[6].Trim());
             }
             
             origiHashtable.Add(currentElement.iEL, currentElement);
@@ -281,13 +281,13 @@ namespace Revit.MS
 
             Element currentElement = new Element();
 
-            currentElement.iEL = Int32.Parse(iAttrArr[0].ToString().Trim());
+            currentElement.iEL = Int32.Parse(iAttrArr[0].Trim());
 
             // BEAM or BRACE
-            if (iAttrArr[1].ToString().Trim() == "BEAM" || iAttrArr[1].ToString().Trim() == "BRACE")
+            if (iAttrArr[1].Trim() == "BEAM" || iAttrArr[1].Trim() == "BRACE")
             {
                 // Member Type
-                if (iAttrArr[1].ToString().Trim() == "BRACE")
+                if (iAttrArr[1].Trim() == "BRACE")
                     currentElement.type = ElementType.BRACE;
                 else
                     currentElement.type = ElementType.BEAM;
@@ -295,50 +295,50 @@ namespace Revit.MS
                 // Rotation Angle
                 currentElement.InitCord(6);
 
-                currentElement.iN1 = Int32.Parse(iAttrArr[5].ToString().Trim());
-                currentElement.iN2 = Int32.Parse(iAttrArr[4].ToString().Trim());
+                currentElement.iN1 = Int32.Parse(iAttrArr[5].Trim());
+                currentElement.iN2 = Int32.Parse(iAttrArr[4].Trim());
 
-                currentElement.Cord[0] = Double.Parse(iAttrArr[7].ToString().Trim());
-                currentElement.Cord[1] = Double.Parse(iAttrArr[8].ToString().Trim());
-                currentElement.Cord[2] = Double.Parse(iAttrArr[9].ToString().Trim());
-                currentElement.Cord[3] = Double.Parse(iAttrArr[10].ToString().Trim());
-                currentElement.Cord[4] = Double.Parse(iAttrArr[11].ToString().Trim());
-                currentElement.Cord[5] = Double.Parse(iAttrArr[12].ToString().Trim());
+                currentElement.Cord[0] = Double.Parse(iAttrArr[7].Trim());
+                currentElement.Cord[1] = Double.Parse(iAttrArr[8].Trim());
+                currentElement.Cord[2] = Double.Parse(iAttrArr[9].Trim());
+                currentElement.Cord[3] = Double.Parse(iAttrArr[10].Trim());
+                currentElement.Cord[4] = Double.Parse(iAttrArr[11].Trim());
+                currentElement.Cord[5] = Double.Parse(iAttrArr[12].Trim());
             }
 
             // TRUSS
-            else if (iAttrArr[1].ToString().Trim() == "TRUSS")
+            else if (iAttrArr[1].Trim() == "TRUSS")
             {
                 currentElement.type = ElementType.TRUSS;
 
                 // Rotation Angle
                 currentElement.InitCord(6);
-                currentElement.iN1 = Int32.Parse(iAttrArr[5].ToString().Trim());
-                currentElement.iN2 = Int32.Parse(iAttrArr[4].ToString().Trim());
-                currentElement.Cord[0] = Double.Parse(iAttrArr[7].ToString().Trim());
-                currentElement.Cord[1] = Double.Parse(iAttrArr[8].ToString().Trim());
-                currentElement.Cord[2] = Double.Parse(iAttrArr[9].ToString().Trim());
-                currentElement.Cord[3] = Double.Parse(iAttrArr[10].ToString().Trim());
-                currentElement.Cord[4] = Double.Parse(iAttrArr[11].ToString().Trim());
-                currentElement.Cord[5] = Double.Parse(iAttrArr[12].ToString().Trim());
+                currentElement.iN1 = Int32.Parse(iAttrArr[5].Trim());
+                currentElement.iN2 = Int32.Parse(iAttrArr[4].Trim());
+                currentElement.Cord[0] = Double.Parse(iAttrArr[7].Trim());
+                currentElement.Cord[1] = Double.Parse(iAttrArr[8].Trim());
+                currentElement.Cord[2] = Double.Parse(iAttrArr[9].Trim());
+                currentElement.Cord[3] = Double.Parse(iAttrArr[10].Trim());
+                currentElement.Cord[4] = Double.Parse(iAttrArr[11].Trim());
+                currentElement.Cord[5] = Double.Parse(iAttrArr[12].Trim());
             }
 
             // PLATE
-            else if (iAttrArr[1].ToString().Trim() == "FLOOR" || iAttrArr[1].ToString().Trim() == "WALL")
+            else if (iAttrArr[1].Trim() == "FLOOR" || iAttrArr[1].Trim() == "WALL")
             {
                 // Member Type
-                if (iAttrArr[1].ToString().Trim() == "FLOOR")
+                if (iAttrArr[1].Trim() == "FLOOR")
                     currentElement.type = ElementType.FLOOR;
                 else
                     currentElement.type = ElementType.WALL;
 
                 // Sub-division
-                currentElement.iSUB = Int32.Parse(iAttrArr[5].ToString().Trim());
+                currentElement.iSUB = Int32.Parse(iAttrArr[5].Trim());
 
                 // Sub-division width
-                currentElement.iWID = Int32.Parse(iAttrArr[6].ToString().Trim());
+                currentElement.iWID = Int32.Parse(iAttrArr[6].Trim());
 
-                currentElement.iN1 = Int32.Parse(iAttrArr[4].ToString().Trim());
+                currentElement.iN1 = Int32.Parse(iAttrArr[4].Trim());
                 currentElement.InitCord(currentElement.iN1 * 3);
                 int j = 0;
                 while (j < currentElement.iN1)
@@ -348,21 +348,21 @@ namespace Revit.MS
                     if (strArr[i] == "") continue;
 
                     string[] strCoef = strArr[i].Split(sSplit.ToCharArray());
-                    currentElement.Cord[j * 3] = Double.Parse(strCoef[0].ToString().Trim());
-                    currentElement.Cord[j * 3 + 1] = Double.Parse(strCoef[1].ToString().Trim());
-                    currentElement.Cord[j * 3 + 2] = Double.Parse(strCoef[2].ToString().Trim());
+                    currentElement.Cord[j * 3] = Double.Parse(strCoef[0].Trim());
+                    currentElement.Cord[j * 3 + 1] = Double.Parse(strCoef[1].Trim());
+                    currentElement.Cord[j * 3 + 2] = Double.Parse(strCoef[2].Trim());
                     j++;
                 }
             }
 
             // Section Property
-            currentElement.iMAT = Int32.Parse(iAttrArr[2].ToString().Trim());
-            currentElement.iPRO = Int32.Parse(iAttrArr[3].ToString().Trim());
+            currentElement.iMAT = Int32.Parse(iAttrArr[2].Trim());
+            currentElement.iPRO = Int32.Parse(iAttrArr[3].Trim());
 
             // As in the original reader, field 6 is the angle only for types up to TRUSS; for
             // FLOOR and WALL it is the sub-division width.
             if (currentElement.type <= ElementType.TRUSS)
-                currentElement.angle = Double.Parse(iAttrArr[6].ToString().Trim());
+                currentElement.angle = Double.Parse(iAttrArr[6].Trim());
             
             origiArraylist.Add(currentElement);
 

@@ -36,9 +36,9 @@ namespace Revit.MS
 
             RevitMSElementMap mapItem = new RevitMSElementMap();
 
-            mapItem.m_idRevitElementID = Int32.Parse(iAttrArr[0].ToString().Trim());
-            mapItem.m_iMSNumber = Int32.Parse(iAttrArr[1].ToString().Trim());
-            mapItem.m_sMSType = iAttrArr[2].ToString().Trim();
+            mapItem.m_idRevitElementID = Int32.Parse(iAttrArr[0].Trim());
+            mapItem.m_iMSNumber = Int32.Parse(iAttrArr[1].Trim());
+            mapItem.m_sMSType = iAttrArr[2].Trim();
 
             // A repeated Revit element id throws and ends the read.
             origiHashtable.Add(mapItem.m_idRevitElementID, mapItem);
@@ -53,9 +53,9 @@ namespace Revit.MS
 
             RevitMSElementMap mapItem = new RevitMSElementMap();
 
-            mapItem.m_idRevitElementID = Int32.Parse(iAttrArr[0].ToString().Trim());
-            mapItem.m_iMSNumber = Int32.Parse(iAttrArr[1].ToString().Trim());
-            mapItem.m_sMSType = iAttrArr[2].ToString().Trim();
+            mapItem.m_idRevitElementID = Int32.Parse(iAttrArr[0].Trim());
+            mapItem.m_iMSNumber = Int32.Parse(iAttrArr[1].Trim());
+            mapItem.m_sMSType = iAttrArr[2].Trim();
 
             origiArraylist.Add(mapItem);
 

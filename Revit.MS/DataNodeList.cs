@@ -105,10 +105,10 @@ namespace Revit.MS
             Node currentNode = new Node();
             
             // Row format: number, x, y, z. Rows with fewer fields throw and end the read.
-            currentNode.iNo = Int32.Parse(iAttrArr[0].ToString().Trim());
-            currentNode.cx = Double.Parse(iAttrArr[1].ToString().Trim());
-            currentNode.cy = Double.Parse(iAttrArr[2].ToString().Trim());
-            currentNode.cz = Double.Parse(iAttrArr[3].ToString().Trim());
+            currentNode.iNo = Int32.Parse(iAttrArr[0].Trim());
+            currentNode.cx = Double.Parse(iAttrArr[1].Trim());
+            currentNode.cy = Double.Parse(iAttrArr[2].Trim());
+            currentNode.cz = Double.Parse(iAttrArr[3].Trim());
 
             // A repeated node number throws here, so the original block must hold unique numbers.
             origiHashtable.Add(currentNode.iNo, currentNode);
@@ -123,10 +123,10 @@ namespace Revit.MS
 
             Node currentNode = new Node();
 
-            currentNode.iNo = Int32.Parse(iAttrArr[0].ToString().Trim());
-            currentNode.cx = Double.Parse(iAttrArr[1].ToString().Trim());
-            currentNode.cy = Double.Parse(iAttrArr[2].ToString().Trim());
-            currentNode.cz = Double.Parse(iAttrArr[3].ToString().Trim());
+            currentNode.iNo = Int32.Parse(iAttrArr[0].Trim());
+            currentNode.cx = Double.Parse(iAttrArr[1].Trim());
+            currentNode.cy = Double.Parse(iAttrArr[2].Trim());
+            currentNode.cz = Double.Parse(iAttrArr[3].Trim());
 
             origiArraylist.Add(currentNode);
 

@@ -82,21 +82,21 @@ namespace Revit.MS
             Material currentMaterial = new Material();
 
             // Row fields: number, type, name, fy, fc.
-            currentMaterial.iMAT = Int32.Parse(iAttrArr[0].ToString().Trim());
+            currentMaterial.iMAT = Int32.Parse(iAttrArr[0].Trim());
             
             // Any type text not listed leaves the type at its default value.
-            if (iAttrArr[1].ToString().Trim() == "STEEL")
+            if (iAttrArr[1].Trim() == "STEEL")
                 currentMaterial.type = MaterialType.STEEL;
-            else if(iAttrArr[1].ToString().Trim() == "CONC")
+            else if(iAttrArr[1].Trim() == "CONC")
                 currentMaterial.type = MaterialType.CONC;
-            else if(iAttrArr[1].ToString().Trim() == "SRC")
+            else if(iAttrArr[1].Trim() == "SRC")
                 currentMaterial.type = MaterialType.SRC;
-            else if(iAttrArr[1].ToString().Trim() == "USER")
+            else if(iAttrArr[1].Trim() == "USER")
                 currentMaterial.type = MaterialType.USER;
 
-            currentMaterial.mName = iAttrArr[2].ToString().Trim();
-            currentMaterial.fy = Double.Parse(iAttrArr[3].ToString().Trim());
-            currentMaterial.fc = Double.Parse(iAttrArr[4].ToString().Trim());            
+            currentMaterial.mName = iAttrArr[2].Trim();
+            currentMaterial.fy = Double.Parse(iAttrArr[3].Trim());
+            currentMaterial.fc = Double.Parse(iAttrArr[4].Trim());            
             
             origiHashtable.Add(currentMaterial.iMAT, currentMaterial);
 
@@ -110,20 +110,20 @@ namespace Revit.MS
 
             Material currentMaterial = new Material();
 
-            currentMaterial.iMAT = Int32.Parse(iAttrArr[0].ToString().Trim());
+            currentMaterial.iMAT = Int32.Parse(iAttrArr[0].Trim());
 
-            if (iAttrArr[1].ToString().Trim() == "STEEL")
+            if (iAttrArr[1].Trim() == "STEEL")
                 currentMaterial.type = MaterialType.STEEL;
-            else if (iAttrArr[1].ToString().Trim() == "CONC")
+            else if (iAttrArr[1].Trim() == "CONC")
                 currentMaterial.type = MaterialType.CONC;
-            else if (iAttrArr[1].ToString().Trim() == "SRC")
+            else if (iAttrArr[1].Trim() == "SRC")
                 currentMaterial.type = MaterialType.SRC;
-            else if (iAttrArr[1].ToString().Trim() == "USER")
+            else if (iAttrArr[1].Trim() == "USER")
                 currentMaterial.type = MaterialType.USER;
 
-            currentMaterial.mName = iAttrArr[2].ToString().Trim();
-            currentMaterial.fy = Double.Parse(iAttrArr[3].ToString().Trim());
-            currentMaterial.fc = Double.Parse(iAttrArr[4].ToString().Trim());
+            currentMaterial.mName = iAttrArr[2].Trim();
+            currentMaterial.fy = Double.Parse(iAttrArr[3].Trim());
+            currentMaterial.fc = Double.Parse(iAttrArr[4].Trim());
 
             origiArraylist.Add(currentMaterial);
 

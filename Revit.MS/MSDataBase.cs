@@ -83,7 +83,6 @@ namespace Revit.MS
             }
             catch (Exception ex)
             {
-                ex.ToString();
                 Console.WriteLine(ex);
                 throw;
             }
@@ -128,7 +127,6 @@ namespace Revit.MS
             }
             catch (Exception ex)
             {
-                ex.ToString();
                 Console.WriteLine(ex);
                 throw;
             }
