@@ -523,60 +523,59 @@ namespace FenviLio
             List<float> list = new List<float>();
             for (int i = 0; i < 12; i++)
             {
-                string text = DefText;
-                if (text != null)
+                if (DefText != null)
                 {
-                    if (text == "SD")
+                    if (DefText == "SD")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Sd(i));
                         continue;
                     }
-                    if (text == "CrestHt")
+                    if (DefText == "CrestHt")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getCrestHt(i));
                         continue;
                     }
-                    if (text == "CrestX")
+                    if (DefText == "CrestX")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getCrestX(i));
                         continue;
                     }
-                    if (text == "UpwLen")
+                    if (DefText == "UpwLen")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getUpwLen(i));
                         continue;
                     }
-                    if (text == "DnwLen")
+                    if (DefText == "DnwLen")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getDnwLen(i));
                         continue;
                     }
-                    if (text == "BaseAlt")
+                    if (DefText == "BaseAlt")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getBaseAlt(i));
                         continue;
                     }
-                    if (text == "ToSea")
+                    if (DefText == "ToSea")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getToSea(i));
                         continue;
                     }
-                    if (text == "InTown")
+                    if (DefText == "InTown")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getInTown(i));
                         continue;
                     }
-                    if (text == "ObsHt")
+                    if (DefText == "ObsHt")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getObsHt(i));
                         continue;
                     }
-                    if (text == "ObsSep")
+                    if (DefText == "ObsSep")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.getObsSep(i));
                         continue;
                     }
-                    if (text == "CrestHt/UpwLen")
+                    if (DefText == "CrestHt/UpwLen")
                     {
                         if (Bve3Xfrm_BVe3X1.getUpwLen(i) == 0f)
                         {
@@ -588,27 +587,27 @@ namespace FenviLio
                         }
                         continue;
                     }
-                    if (text == "0.8*ObsHt")
+                    if (DefText == "0.8*ObsHt")
                     {
                         list.Add(0.8f * Bve3Xfrm_BVe3X1.getObsHt(i));
                         continue;
                     }
-                    if (text == "BSGust" || text == "QBSGust")
+                    if (DefText == "BSGust" || DefText == "QBSGust")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSGust(i));
                         continue;
                     }
-                    if (text == "BSMean" || text == "QBSMean")
+                    if (DefText == "BSMean" || DefText == "QBSMean")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSMean(i));
                         continue;
                     }
-                    if (text == "BSTurb" || text == "QBSTurb")
+                    if (DefText == "BSTurb" || DefText == "QBSTurb")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSTurb(i));
                         continue;
                     }
-                    if (text == "DGGust" || text == "QDGGust")
+                    if (DefText == "DGGust" || DefText == "QDGGust")
                     {
                         if (mDesignCode == 2)
                         {
@@ -620,7 +619,7 @@ namespace FenviLio
                         }
                         continue;
                     }
-                    if (text == "DGMean" || text == "QDGMean")
+                    if (DefText == "DGMean" || DefText == "QDGMean")
                     {
                         if (mDesignCode == 2)
                         {
@@ -632,7 +631,7 @@ namespace FenviLio
                         }
                         continue;
                     }
-                    if (text == "DGTurb" || text == "QDGTurb")
+                    if (DefText == "DGTurb" || DefText == "QDGTurb")
                     {
                         if (mDesignCode == 2)
                         {
@@ -644,152 +643,152 @@ namespace FenviLio
                         }
                         continue;
                     }
-                    if (text == "DGVal" || text == "QDGVal")
+                    if (DefText == "DGVal" || DefText == "QDGVal")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSDGVal(i));
                         continue;
                     }
-                    if (text == "DirVal" || text == "QDirVal")
+                    if (DefText == "DirVal" || DefText == "QDirVal")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSDirVal(i));
                         continue;
                     }
-                    if (text == "He")
+                    if (DefText == "He")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.He(i));
                         continue;
                     }
-                    if (text == "HybridCa")
+                    if (DefText == "HybridCa")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSHybCa(i));
                         continue;
                     }
-                    if (text == "BSMeanFac")
+                    if (DefText == "BSMeanFac")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSMeanFac(i));
                         continue;
                     }
-                    if (text == "BSTurbFac")
+                    if (DefText == "BSTurbFac")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.BSTurbFac(i));
                         continue;
                     }
-                    if (text == "DGDuration")
+                    if (DefText == "DGDuration")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.DGDuration(i));
                         continue;
                     }
-                    if (text == "DGGustFac")
+                    if (DefText == "DGGustFac")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.DGGustFac(i));
                         continue;
                     }
-                    if (text == "DGMeanFac")
+                    if (DefText == "DGMeanFac")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.DGMeanFac(i));
                         continue;
                     }
-                    if (text == "DGSx")
+                    if (DefText == "DGSx")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.DGSx(i));
                         continue;
                     }
-                    if (text == "DGTurbFac")
+                    if (DefText == "DGTurbFac")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.DGTurbFac(i));
                         continue;
                     }
-                    if (text == "gt")
+                    if (DefText == "gt")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.gt(i));
                         continue;
                     }
-                    if (text == "SA")
+                    if (DefText == "SA")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Sa(i));
                         continue;
                     }
-                    if (text == "SB")
+                    if (DefText == "SB")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Sb(i));
                         continue;
                     }
-                    if (text == "SC")
+                    if (DefText == "SC")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Sc(i));
                         continue;
                     }
-                    if (text == "Sh")
+                    if (DefText == "Sh")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Sh(i));
                         continue;
                     }
-                    if (text == "ST")
+                    if (DefText == "ST")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.St(i));
                         continue;
                     }
-                    if (text == "Tc")
+                    if (DefText == "Tc")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Tc(i));
                         continue;
                     }
-                    if (text == "Tt")
+                    if (DefText == "Tt")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Tt(i));
                         continue;
                     }
-                    if (text == "Zd")
+                    if (DefText == "Zd")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Zd(i));
                         continue;
                     }
-                    if (text == "ENGust" || text == "QENGust")
+                    if (DefText == "ENGust" || DefText == "QENGust")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.ENGust(i));
                         continue;
                     }
-                    if (text == "ENMean" || text == "QENMean")
+                    if (DefText == "ENMean" || DefText == "QENMean")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.ENMean(i));
                         continue;
                     }
-                    if (text == "ENTurb" || text == "QENTurb")
+                    if (DefText == "ENTurb" || DefText == "QENTurb")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.ENTurb(i));
                         continue;
                     }
-                    if (text == "Calt")
+                    if (DefText == "Calt")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Calt(i));
                         continue;
                     }
-                    if (text == "Ce")
+                    if (DefText == "Ce")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Ce(i));
                         continue;
                     }
-                    if (text == "CrT")
+                    if (DefText == "CrT")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.CrT(i));
                         continue;
                     }
-                    if (text == "Cr")
+                    if (DefText == "Cr")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Cr(i));
                         continue;
                     }
-                    if (text == "CeT")
+                    if (DefText == "CeT")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.CeT(i));
                         continue;
                     }
-                    if (text == "Iv")
+                    if (DefText == "Iv")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.Iv(i));
                         continue;
                     }
-                    if (text == "kIT")
+                    if (DefText == "kIT")
                     {
                         list.Add(Bve3Xfrm_BVe3X1.kIT(i));
                         continue;
